@@ -1,0 +1,89 @@
+Public Class ShortcutKeyForm
+    Friend ShortCutKey As String = ""
+    Private Modoki As SettingsForm
+    Private Const WS_EX_TOOLWINDOW As Integer = &H80
+    Private Sub Setting_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        ' The owner must be a SettingsForm, because every handler reaches through it.
+        Modoki = Me.Owner
+        TextBoxShortCutKey.Text = Modoki.HookWindow.ShortCutKey
+        With ToolTipHelp
+            .UseFading = True
+            .UseAnimation = True
+            .ToolTipTitle = Application.ProductName
+            .InitialDelay = 1200 'ツール・チップが表示されるまでの時間。
+            .ReshowDelay = 700 'ツール・チップが再表示されるまでの時間。
+            .AutoPopDelay = 12000 '始めの数秒間は表示だが、その後消えるとき。フォームが消えると見えない。
+        End With
+    End Sub
+    Protected Overrides ReadOnly Property CreateParams() As CreateParams
+        Get
+            Dim createparam As CreateParams = MyBase.CreateParams
+            ' The tool-window style keeps the dialog out of the taskbar and Alt+Tab.
+            createparam.ExStyle = createparam.ExStyle Or WS_EX_TOOLWINDOW
+            Return createparam
+        End Get
+    End Property
+
+    Private Sub Setting_Shown(sender As Object, e As EventArgs) Handles Me.Shown
+        If Not TextBoxShortCutKey.Focused Then
+            TextBoxShortCutKey.Focus()
+        End If
+    End Sub
+
+    Private Sub ButtonNone_Click(sender As Object, e As EventArgs) Handles ButtonNone.Click
+        Modoki.HookWindow.ShortCutKey = ""
+        ' No tells the caller the shortcut was cleared, which is different from OK.
+        Me.DialogResult = System.Windows.Forms.DialogResult.No
+    End Sub
+
+    Private Sub ButtonOK_Click(sender As Object, e As EventArgs) Handles ButtonOK.Click
+        Try
+            Dim iSelectedNumber As Integer = Modoki.Get_SelectedTableNumber(Modoki.EditedSettings)
+            If TextBoxShortCutKey.Text = "なし" Or String.IsNullOrEmpty(TextBoxShortCutKey.Text) Then
+                Modoki.HookWindow.ShortCutKey = ""
+            Else
+                ' This checks the recorded shortcut rather than the text box. The two stay equal
+                ' because of the TextChanged handler.
+                If Modoki.HookWindow.ShortCutKey.IndexOf("[Alt]") = -1 AndAlso
+                    Modoki.HookWindow.ShortCutKey.IndexOf("[Ctrl]") = -1 AndAlso
+                    Modoki.HookWindow.ShortCutKey.IndexOf("[Shift]") = -1 Then
+                    Modoki.DialogHelper.Show(Modoki.Config.Global_Text(202), MessageBoxIcon.Error)
+                    ' DialogResult None keeps the dialog open so the user can try another key.
+                    Me.DialogResult = DialogResult.None
+                    TextBoxShortCutKey.Focus()
+                    Exit Sub
+                End If
+                For l As Integer = 0 To Modoki.EditedSettings.Tables(iSelectedNumber).ShortCutKey.Length - 1
+                    ' The entry being edited is skipped, so keeping its own current shortcut is
+                    ' not refused as a duplicate.
+                    If Modoki.EditedSettings.Tables(iSelectedNumber).ShortCutKey(l) = Modoki.HookWindow.ShortCutKey And Not l = Modoki.DataGridViewSettingArea.CurrentRow.Index Then
+                        Modoki.DialogHelper.Show(Modoki.Config.Global_Text(205), MessageBoxIcon.Error)
+                        Me.DialogResult = DialogResult.None
+                        TextBoxShortCutKey.Focus()
+                        Exit Sub
+                    End If
+                Next
+                Modoki.HookWindow.ShortCutKey = TextBoxShortCutKey.Text
+            End If
+            Me.DialogResult = DialogResult.OK
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub ButtonCancel_Click(sender As Object, e As EventArgs) Handles ButtonCancel.Click
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
+    End Sub
+
+    Private Sub TextBoxShortCutKey_KeyDown(sender As Object, e As KeyEventArgs) Handles TextBoxShortCutKey.KeyDown
+        ' Each key press replaces the whole shortcut with the text built from that key event.
+        Modoki.HookWindow.ShortCutKey = Modoki.DialogHelper.GetKeyText(e)
+        TextBoxShortCutKey.Text = Modoki.HookWindow.ShortCutKey
+    End Sub
+
+    Private Sub TextBoxShortCutKey_TextChanged(sender As Object, e As EventArgs) Handles TextBoxShortCutKey.TextChanged
+        ' Any text change other than one made by KeyDown is reverted to the recorded shortcut, so
+        ' typed or pasted characters never stay. The second assignment leaves the text unchanged,
+        ' so no further event follows.
+        TextBoxShortCutKey.Text = Modoki.HookWindow.ShortCutKey
+    End Sub
+End Class
