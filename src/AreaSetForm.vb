@@ -137,7 +137,19 @@ Public Class AreaSetForm
 
         ' この呼び出しはデザイナーで必要です。
         InitializeComponent()
+        AttachDpiChanged()
 
+    End Sub
+
+    ''' <summary>
+    ''' Attaches C00_FormDpiChanged where the framework has the DpiChanged event. Mono's Windows
+    ''' Forms has none, and a Handles clause on it would make the form uncreatable there.
+    ''' </summary>
+    Private Sub AttachDpiChanged()
+        Dim dpiChangedEvent As System.Reflection.EventInfo = GetType(Form).GetEvent("DpiChanged")
+        If dpiChangedEvent IsNot Nothing Then
+            dpiChangedEvent.AddEventHandler(Me, [Delegate].CreateDelegate(dpiChangedEvent.EventHandlerType, Me, New EventHandler(AddressOf C00_FormDpiChanged).Method))
+        End If
     End Sub
 #End Region 'コンストラクタ
 
@@ -158,11 +170,11 @@ Public Class AreaSetForm
             Form1CastValue = CType(Owner, SettingsForm)
 
             '表示倍率による補正値の設定
-            Call ApplyScale(Form1CastValue.Scale.Factor)
+            Call ApplyScale(Form1CastValue.Scale.ScaleFactor)
 
             ' This minimum holds only while C06_btn_pos runs. It is replaced right after by the
             ' limits below.
-            Me.MinimumSize = New Size(CInt(BasePaddingX * Form1CastValue.Scale.Factor + WidthAdjustValue), CInt(BasePaddingY * Form1CastValue.Scale.Factor + HeightAdjustValue))
+            Me.MinimumSize = New Size(CInt(BasePaddingX * Form1CastValue.Scale.ScaleFactor + WidthAdjustValue), CInt(BasePaddingY * Form1CastValue.Scale.ScaleFactor + HeightAdjustValue))
 
             'ボタンの位置を調整
             Call C06_btn_pos()
@@ -326,10 +338,10 @@ Public Class AreaSetForm
 
                 ' Text box fonts are 12 pt times the scale factor, matching the 12 pt designer
                 ' font at 1.0. At 1.5 they become 18 pt.
-                TextBoxLocationX.Font = New Font("ＭＳ ゴシック", CSng(12.0! * Form1CastValue.Scale.Factor))
-                TextBoxLocationY.Font = New Font("ＭＳ ゴシック", CSng(12.0! * Form1CastValue.Scale.Factor))
-                TextBoxSizeWidth.Font = New Font("ＭＳ ゴシック", CSng(12.0! * Form1CastValue.Scale.Factor))
-                TextBoxSizeHeight.Font = New Font("ＭＳ ゴシック", CSng(12.0! * Form1CastValue.Scale.Factor))
+                TextBoxLocationX.Font = New Font("ＭＳ ゴシック", CSng(12.0! * Form1CastValue.Scale.ScaleFactor))
+                TextBoxLocationY.Font = New Font("ＭＳ ゴシック", CSng(12.0! * Form1CastValue.Scale.ScaleFactor))
+                TextBoxSizeWidth.Font = New Font("ＭＳ ゴシック", CSng(12.0! * Form1CastValue.Scale.ScaleFactor))
+                TextBoxSizeHeight.Font = New Font("ＭＳ ゴシック", CSng(12.0! * Form1CastValue.Scale.ScaleFactor))
 
                 '枠サイズの設定
                 ApplySize(sizeWidthRnd, sizeHeightRnd)
@@ -355,13 +367,13 @@ Public Class AreaSetForm
     ''' </summary>
     ''' <param name="sender">イベントの送信元</param>
     ''' <param name="e">イベント発生時の状態</param>
-    Private Sub C00_FormDpiChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DpiChangedEventArgs) Handles Me.DpiChanged
+    Private Sub C00_FormDpiChanged(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
             ' ApplyScale and C06_btn_pos run after the owner call and read the owner's
-            ' Scale.Factor. MinimumSize, MaximumSize and the frame size are left as they were.
-            Form1CastValue.UpdateWindowsVersion()
+            ' Scale.ScaleFactor. MinimumSize, MaximumSize and the frame size are left as they were.
+            Form1CastValue.RefreshScaleFactor()
 
-            ApplyScale(Form1CastValue.Scale.Factor)
+            ApplyScale(Form1CastValue.Scale.ScaleFactor)
 
             C06_btn_pos()
         Catch ex As Exception
@@ -433,33 +445,33 @@ Public Class AreaSetForm
         Try
             '位置・サイズのTextBoxの位置を設定
             TextBoxLocationX.Location = _
-            New Point(ButtonRndLocation.Location.X + ButtonRndLocation.Width + CInt(HorizontalGap * Form1CastValue.Scale.Factor), _
+            New Point(ButtonRndLocation.Location.X + ButtonRndLocation.Width + CInt(HorizontalGap * Form1CastValue.Scale.ScaleFactor), _
                       CInt(ButtonRndLocation.Location.Y + ((ButtonRndLocation.Height - TextBoxLocationX.Height) / 2)))
             TextBoxLocationY.Location = _
-            New Point(ButtonRndLocation.Location.X + ButtonRndLocation.Width + TextBoxLocationX.Width + CInt(HorizontalGap * 2 * Form1CastValue.Scale.Factor), _
+            New Point(ButtonRndLocation.Location.X + ButtonRndLocation.Width + TextBoxLocationX.Width + CInt(HorizontalGap * 2 * Form1CastValue.Scale.ScaleFactor), _
                       CInt(ButtonRndLocation.Location.Y + ((ButtonRndLocation.Height - TextBoxLocationY.Height) / 2)))
 
             TextBoxSizeWidth.Location = _
-            New Point(ButtonRndSize.Location.X + ButtonRndSize.Width + CInt(HorizontalGap * Form1CastValue.Scale.Factor), _
+            New Point(ButtonRndSize.Location.X + ButtonRndSize.Width + CInt(HorizontalGap * Form1CastValue.Scale.ScaleFactor), _
                       CInt(ButtonRndSize.Location.Y + ((ButtonRndSize.Height - TextBoxSizeWidth.Height) / 2)))
             TextBoxSizeHeight.Location = _
-            New Point(ButtonRndSize.Location.X + ButtonRndSize.Width + TextBoxSizeHeight.Width + CInt(HorizontalGap * 2 * Form1CastValue.Scale.Factor), _
+            New Point(ButtonRndSize.Location.X + ButtonRndSize.Width + TextBoxSizeHeight.Width + CInt(HorizontalGap * 2 * Form1CastValue.Scale.ScaleFactor), _
                       CInt(ButtonRndSize.Location.Y + ((ButtonRndSize.Height - TextBoxSizeHeight.Height) / 2)))
 
             'ボタンの位置を設定
             ButtonCancel.Location = _
-                New Point(Me.Size.Width - ButtonCancel.Width - (CInt(HorizontalGap * Form1CastValue.Scale.Factor)), _
-                               Me.Height - ButtonCancel.Height - (CInt(HorizontalGap * 2 * Form1CastValue.Scale.Factor)))
+                New Point(Me.Size.Width - ButtonCancel.Width - (CInt(HorizontalGap * Form1CastValue.Scale.ScaleFactor)), _
+                               Me.Height - ButtonCancel.Height - (CInt(HorizontalGap * 2 * Form1CastValue.Scale.ScaleFactor)))
             ' OK and None are also offset by Cancel's width, leaving LayoutMarginY times the
             ' factor between neighbours. For a 400x250 form at scale 1.0: Cancel X is 287, OK X is
             ' 400 - 86 - 86 - 34 = 194 and None X is 101. All three sit at Y = 250 - 33 - 54 =
             ' 163.
             ButtonOK.Location = _
-                New Point(Me.Size.Width - ButtonCancel.Width - ButtonOK.Width - (CInt((HorizontalGap + LayoutMarginY) * Form1CastValue.Scale.Factor)), _
-                               Me.Height - ButtonOK.Height - (CInt(HorizontalGap * 2 * Form1CastValue.Scale.Factor)))
+                New Point(Me.Size.Width - ButtonCancel.Width - ButtonOK.Width - (CInt((HorizontalGap + LayoutMarginY) * Form1CastValue.Scale.ScaleFactor)), _
+                               Me.Height - ButtonOK.Height - (CInt(HorizontalGap * 2 * Form1CastValue.Scale.ScaleFactor)))
             ButtonNone.Location = _
-                New Point(Me.Size.Width - ButtonCancel.Width - ButtonOK.Width - ButtonNone.Width - (CInt((HorizontalGap + LayoutMarginY * 2) * Form1CastValue.Scale.Factor)), _
-                               Me.Height - ButtonNone.Height - (CInt(HorizontalGap * 2 * Form1CastValue.Scale.Factor)))
+                New Point(Me.Size.Width - ButtonCancel.Width - ButtonOK.Width - ButtonNone.Width - (CInt((HorizontalGap + LayoutMarginY * 2) * Form1CastValue.Scale.ScaleFactor)), _
+                               Me.Height - ButtonNone.Height - (CInt(HorizontalGap * 2 * Form1CastValue.Scale.ScaleFactor)))
 
         Catch ex As Exception
             '例外は無視する
@@ -492,8 +504,8 @@ Public Class AreaSetForm
             ' Rounding is done by the owner's helper. The new Location raises Move, which updates
             ' the position boxes.
             Location = _
-                New Point(Form1CastValue.DialogHelper.Rounding.RoundValue(Me.Location.X, 1), _
-                          Form1CastValue.DialogHelper.Rounding.RoundValue(Me.Location.Y, 1))
+                New Point(Form1CastValue.DialogHelper.Api.RoundToPrecision(Me.Location.X, 1), _
+                          Form1CastValue.DialogHelper.Api.RoundToPrecision(Me.Location.Y, 1))
         Catch ex As Exception
             '例外は無視する
         End Try
@@ -544,8 +556,8 @@ Public Class AreaSetForm
 
             ' ApplySize may clamp the rounded values, so the boxes below show sizeWidthRnd and
             ' sizeHeightRnd rather than the rounded numbers.
-            roundedWidth = Form1CastValue.DialogHelper.Rounding.RoundValue(Me.sizeWidthRnd, 1)
-            roundedHeight = Form1CastValue.DialogHelper.Rounding.RoundValue(Me.sizeHeightRnd, 1)
+            roundedWidth = Form1CastValue.DialogHelper.Api.RoundToPrecision(Me.sizeWidthRnd, 1)
+            roundedHeight = Form1CastValue.DialogHelper.Api.RoundToPrecision(Me.sizeHeightRnd, 1)
 
             'サイズを反映
             ApplySize(roundedWidth, roundedHeight)
@@ -1143,7 +1155,7 @@ Public Class AreaSetForm
     ''' <param name="sizeFont">表示倍率</param>
     Friend Sub ApplyScale(sizeFont As Single)
         ' The adjust values start at 14 and 7 at scale 1.0. At 1.5 they become 14 + 0.5 × 8 = 18
-        ' and 7 + 0.5 × 4 = 9. Both call sites pass the owner's Scale.Factor.
+        ' and 7 + 0.5 × 4 = 9. Both call sites pass the owner's Scale.ScaleFactor.
         Try
             '幅の補正値
             WidthAdjustValue = CInt(BasePaddingX + (sizeFont - 1.0F) * 8)

@@ -30,18 +30,18 @@ Partial Public Class SettingsForm
                         ' group needs no more TargetNames than AreaNames.
                         ReDim Scale.KeyCodes(LoadedSettings.Groups(Scale.Transparency).AreaNames.Length - 1)
                         allHooked = True
-                        For i As Integer = 0 To LoadedSettings.Groups(Scale.Transparency).TargetNames.Length - 1
+                        For i As Integer = 0 To LoadedSettings.Groups(Scale.Transparency).ShortCutKeys.Length - 1
                             ' Each slot index doubles as its hook key.
                             Scale.KeyCodes(i) = CType(i, Int16)
                             ' Empty target names still get a slot but no hook.
-                            If Not String.IsNullOrEmpty(LoadedSettings.Groups(Scale.Transparency).TargetNames(i)) Then
-                                If Not DialogHelper.SetHook(Scale.KeyCodes(i), LoadedSettings.Groups(Scale.Transparency).TargetNames(i)) Then
+                            If Not String.IsNullOrEmpty(LoadedSettings.Groups(Scale.Transparency).ShortCutKeys(i)) Then
+                                If Not DialogHelper.SetHook(Scale.KeyCodes(i), LoadedSettings.Groups(Scale.Transparency).ShortCutKeys(i)) Then
                                     ' allHooked also marks the first failure, so the names join
                                     ' with newlines and no leading break.
                                     If allHooked Then
-                                        failedNames = LoadedSettings.Groups(Scale.Transparency).TargetNames(i)
+                                        failedNames = LoadedSettings.Groups(Scale.Transparency).ShortCutKeys(i)
                                     Else
-                                        failedNames = failedNames & Environment.NewLine & LoadedSettings.Groups(Scale.Transparency).TargetNames(i)
+                                        failedNames = failedNames & Environment.NewLine & LoadedSettings.Groups(Scale.Transparency).ShortCutKeys(i)
                                     End If
                                     allHooked = False
                                 End If
@@ -62,7 +62,7 @@ Partial Public Class SettingsForm
             End If
             Scale.PressedButton = MouseButtons.None
         Catch ex As Exception
-            ShowMessage(ex.Message)
+            DialogHelper.ShowMessage(ex.Message, MessageBoxIcon.Error)
         Finally
             ' Cleared here as well, so an exception cannot leave a button recorded as pressed.
             Scale.PressedButton = MouseButtons.None
@@ -83,10 +83,10 @@ Partial Public Class SettingsForm
                 Dim allHooked = True
                 ReDim Scale.KeyCodes(LoadedSettings.Groups(Scale.Transparency).AreaNames.Length - 1)
                 allHooked = True
-                For i As Integer = 0 To LoadedSettings.Groups(Scale.Transparency).TargetNames.Length - 1
+                For i As Integer = 0 To LoadedSettings.Groups(Scale.Transparency).ShortCutKeys.Length - 1
                     Scale.KeyCodes(i) = CType(i, Int16)
-                    If Not String.IsNullOrEmpty(LoadedSettings.Groups(Scale.Transparency).TargetNames(i)) Then
-                        If Not DialogHelper.SetHook(Scale.KeyCodes(i), LoadedSettings.Groups(Scale.Transparency).TargetNames(i)) Then allHooked = False
+                    If Not String.IsNullOrEmpty(LoadedSettings.Groups(Scale.Transparency).ShortCutKeys(i)) Then
+                        If Not DialogHelper.SetHook(Scale.KeyCodes(i), LoadedSettings.Groups(Scale.Transparency).ShortCutKeys(i)) Then allHooked = False
                     End If
                 Next
                 If Not allHooked Then DialogHelper.ShowMessage(Config.GetMessage(203), MessageBoxIcon.Error)
@@ -189,8 +189,9 @@ Partial Public Class SettingsForm
         Me.Visible = False
         If Scale.IsMultiProcess Then _magnetWindow.ButtonRun.BackgroundImage = ResourceAccessor.Wait.ToBitmap
     End Sub
-    Private Sub RefreshVisibility(sender As Object, e As EventArgs) Handles Me.Activated
+    Private Sub RefreshVisibility(sender As Object, e As EventArgs) Handles Me.Activated, Me.Shown
         ' The window stays shown only while IsStartupEnabled is set; OK and Cancel clear it.
+        ' Shown hides it at start too where no window manager activates it (Mono on bare X).
         Me.Visible = Scale.IsStartupEnabled
         If Me.TopMost Then Me.TopMost = False
     End Sub

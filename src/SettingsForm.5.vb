@@ -57,24 +57,24 @@ Partial Public Class SettingsForm
             data.ParentHandle = IntPtr.Zero
             data.Info = Nothing
             ' An empty handle slot leaves the record disabled with all fields reset.
-            If IsNothing(Owner.DialogHelper.WindowApi.ExtraIconHandles(index)) Then
+            If IsNothing(Owner.DialogHelper.Api.ExtraIconHandles(index)) Then
                 ThreadContext.Value = data
                 Return
             End If
-            data.WindowHandle = Owner.DialogHelper.WindowApi.ExtraIconHandles(index)
+            data.WindowHandle = Owner.DialogHelper.Api.ExtraIconHandles(index)
             WinApi.GetWindowThreadProcessId(data.WindowHandle, data.Code)
             Dim proc As Process = Process.GetProcessById(data.Code)
             data.Title = proc.ProcessName
             ' A non-empty process name for the slot selects matching by name. An empty one falls
             ' through to matching only the foreground window.
-            If Not String.IsNullOrEmpty(Owner.LoadedSettings.Profiles(Owner.Scale.ProfileIndex).ProcessNames(Owner.Scale.SlotIndex)) Then
+            If Not String.IsNullOrEmpty(Owner.LoadedSettings.Groups(Owner.Scale.Transparency).ProcessNames(Owner.Scale.SelectedIndex)) Then
                 ProcessListed = True
-                If Owner.LoadedSettings.Profiles(Owner.Scale.ProfileIndex).ProcessNames(Owner.Scale.SlotIndex) = data.Title Then
+                If Owner.LoadedSettings.Groups(Owner.Scale.Transparency).ProcessNames(Owner.Scale.SelectedIndex) = data.Title Then
                     data.TitleBuffer.Clear()
                     WinApi.GetClassName(data.WindowHandle, data.TitleBuffer, data.TitleBuffer.Capacity)
                     ' Class names are compared exactly, so only windows whose class is listed are
                     ' skipped.
-                    For Each className As String In Owner.Scale.ExcludedClassNames
+                    For Each className As String In Owner.Scale.SystemWindowClasses
                         If data.TitleBuffer.ToString() = className Then
                             data.IsEnabled = False
                             ThreadContext.Value = data
@@ -83,7 +83,7 @@ Partial Public Class SettingsForm
                     Next
                     ' The window is restored before GetWindowRect so the rectangle read is not
                     ' that of the minimized window.
-                    If Owner.LoadedSettings.RestoreMinimized AndAlso WinApi.IsIconic(data.WindowHandle) Then
+                    If Owner.LoadedSettings.IsStatusReleased AndAlso WinApi.IsIconic(data.WindowHandle) Then
                         WinApi.ShowWindow(data.WindowHandle, 9)
                     End If
                     If Not WinApi.GetWindowRect(data.WindowHandle, data.Info) Then
@@ -104,7 +104,7 @@ Partial Public Class SettingsForm
                 End If
             ElseIf Not IsNothing(ForegroundHandle) AndAlso ForegroundHandle = data.WindowHandle Then
                 WinApi.GetClassName(data.WindowHandle, data.TitleBuffer, data.TitleBuffer.Capacity)
-                For Each processName As String In Owner.Scale.ExcludedProcessNames
+                For Each processName As String In Owner.Scale.TrayMenuNames
                     If proc.ProcessName = processName Then
                         data.IsEnabled = False
                         ThreadContext.Value = data
@@ -130,7 +130,7 @@ Partial Public Class SettingsForm
             If data.IsEnabled Then
                 ' Width and height both 0 keep the window's current size. IsTopMost records
                 ' whether the saved size is used instead.
-                If Owner.LoadedSettings.Profiles(Owner.Scale.ProfileIndex).Widths(Owner.Scale.SlotIndex) = 0 And Owner.LoadedSettings.Profiles(Owner.Scale.ProfileIndex).Heights(Owner.Scale.SlotIndex) = 0 Then
+                If Owner.LoadedSettings.Groups(Owner.Scale.Transparency).SizesX(Owner.Scale.SelectedIndex) = 0 And Owner.LoadedSettings.Groups(Owner.Scale.Transparency).SizesY(Owner.Scale.SelectedIndex) = 0 Then
                     data.IsTopMost = False
                     data.Info = Nothing
                     If WinApi.GetWindowRect(data.WindowHandle, data.Info) Then
@@ -142,8 +142,8 @@ Partial Public Class SettingsForm
                     End If
                 Else
                     data.IsTopMost = True
-                    data.Index = Owner.LoadedSettings.Profiles(Owner.Scale.ProfileIndex).Widths(Owner.Scale.SlotIndex)
-                    data.Count = Owner.LoadedSettings.Profiles(Owner.Scale.ProfileIndex).Heights(Owner.Scale.SlotIndex)
+                    data.Index = Owner.LoadedSettings.Groups(Owner.Scale.Transparency).SizesX(Owner.Scale.SelectedIndex)
+                    data.Count = Owner.LoadedSettings.Groups(Owner.Scale.Transparency).SizesY(Owner.Scale.SelectedIndex)
                     ' A maximized window is restored so the saved size can take effect.
                     If WinApi.IsZoomed(data.WindowHandle) Then
                         WinApi.ShowWindow(data.WindowHandle, 9)
@@ -151,7 +151,7 @@ Partial Public Class SettingsForm
                 End If
                 ' Left and top both 99999 keep the window's current position. IsVisible records
                 ' whether the saved position is used.
-                If Owner.LoadedSettings.Profiles(Owner.Scale.ProfileIndex).Lefts(Owner.Scale.SlotIndex) = 99999 And Owner.LoadedSettings.Profiles(Owner.Scale.ProfileIndex).Tops(Owner.Scale.SlotIndex) = 99999 Then
+                If Owner.LoadedSettings.Groups(Owner.Scale.Transparency).PositionsX(Owner.Scale.SelectedIndex) = 99999 And Owner.LoadedSettings.Groups(Owner.Scale.Transparency).PositionsY(Owner.Scale.SelectedIndex) = 99999 Then
                     data.IsVisible = False
                     data.Info = Nothing
                     If WinApi.GetWindowRect(data.WindowHandle, data.Info) Then
@@ -163,8 +163,8 @@ Partial Public Class SettingsForm
                     End If
                 Else
                     data.IsVisible = True
-                    data.LeftPosition = Owner.LoadedSettings.Profiles(Owner.Scale.ProfileIndex).Lefts(Owner.Scale.SlotIndex)
-                    data.TopPosition = Owner.LoadedSettings.Profiles(Owner.Scale.ProfileIndex).Tops(Owner.Scale.SlotIndex)
+                    data.LeftPosition = Owner.LoadedSettings.Groups(Owner.Scale.Transparency).PositionsX(Owner.Scale.SelectedIndex)
+                    data.TopPosition = Owner.LoadedSettings.Groups(Owner.Scale.Transparency).PositionsY(Owner.Scale.SelectedIndex)
                     If WinApi.IsZoomed(data.WindowHandle) Then
                         WinApi.ShowWindow(data.WindowHandle, 9)
                     End If

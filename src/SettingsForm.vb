@@ -123,13 +123,14 @@ Partial Public Class SettingsForm
 			Me.HookWindow = New ShortcutKeyForm
 			Me.HookWindow.Visible = False
 			Me.HookWindow.Icon = ResourceAccessor.Normal
-			Me.LocationDialog.ToolTipHelp.SetToolTip(Me.LocationDialog.ButtonNone, Me.Config.GetMessage(105))
-			Me.LocationDialog.ToolTipHelp.SetToolTip(Me.LocationDialog.ButtonOK, Me.Config.GetMessage(110))
-			Me.LocationDialog.ToolTipHelp.SetToolTip(Me.LocationDialog.ButtonCancel, Me.Config.GetMessage(111))
+			Me.HookWindow.ToolTipHelp.SetToolTip(Me.HookWindow.ButtonNone, Me.Config.GetMessage(105))
+			Me.HookWindow.ToolTipHelp.SetToolTip(Me.HookWindow.ButtonOK, Me.Config.GetMessage(110))
+			Me.HookWindow.ToolTipHelp.SetToolTip(Me.HookWindow.ButtonCancel, Me.Config.GetMessage(111))
 
 			Me._registrationForm = New RegistrationForm
 			Me._registrationForm.Icon = ResourceAccessor.Normal
 			AddHandler Me._registrationForm.ButtonOK.Click, AddressOf OnSerialOkClick
+			AddHandler Me._registrationForm.LinkLabelRegistURL.LinkClicked, AddressOf OpenVendorPage
 			Me._registrationForm.Visible = False
 
 			'イベント設定
@@ -146,7 +147,7 @@ Partial Public Class SettingsForm
 				If Me.DialogHelper.cF_SettingGet(Me.Scale.EnvironmentFilePath, _DicKeyAndValue, True) Then
 					Me.Config.MergeSettings(Me.Config.ImportSettings(_DicKeyAndValue), Me.LoadedSettings, False)  '保存中の設定をメモリへ配置
 				Else
-					Me.DialogHelper.cF_ErrorMessageShow(Me.Config.GetMessage(301), MessageBoxIcon.Warning)
+					Me.DialogHelper.ShowMessage(Me.Config.GetMessage(301), MessageBoxIcon.Warning)
 				End If
 			End If
 			' The non-flagged copy runs after the main environment file is merged. The flagged
@@ -170,7 +171,7 @@ Partial Public Class SettingsForm
 
 			'二重起動の判定
 			If Not Me.LoadedSettings.IsMultiProcess AndAlso Process.GetProcessesByName(Process.GetCurrentProcess.ProcessName).Length > 1 Then
-				Me.DialogHelper.cF_ErrorMessageShow("二重起動できません。", MessageBoxIcon.Error)
+				Me.DialogHelper.ShowMessage("二重起動できません。", MessageBoxIcon.Error)
 				Me.Close()
 				End
 			End If
@@ -187,6 +188,8 @@ Partial Public Class SettingsForm
 
 			Call Me.Config.RaiseExit()
 			Me.cF_GroupSet(Me.LoadedSettings, False)
+			If Me.Scale.IsMultiProcess Then Me.RegisterActiveGroupHotkeys()
+			Call Me.Config.RaiseSizeChanged()
 
 			'タブインデックスを手動設定
 			Me.CheckBoxStartup.TabIndex = 1
@@ -212,7 +215,7 @@ Partial Public Class SettingsForm
 		Catch ex As Exception
 			' Any failure during load shows its message and then releases handlers and closes the
 			' form.
-			Me.DialogHelper.cF_ErrorMessageShow(ex.Message, MessageBoxIcon.Error)
+			Me.DialogHelper.ShowMessage(ex.Message, MessageBoxIcon.Error)
 			Call Me.ReleaseHandlersAndClose(sender, e)
 		Finally
 			Me._isInitialized = False
@@ -232,7 +235,7 @@ Partial Public Class SettingsForm
 			ElseIf Control.MouseButtons = MouseButtons.Right Then
 				For i As Integer = 0 To Me.Scale.KeyCodes.Length - 1
 					If Me.Scale.KeyCodes(i) <> 1 Then
-						Me.DialogHelper.cF_KeyRelease(Me.Scale.KeyCodes(i))
+						Me.DialogHelper.ReleaseHook(Me.Scale.KeyCodes(i))
 					End If
 				Next
 				Me._magnetWindow.ButtonRun.BackgroundImage = ResourceAccessor.Normal.ToBitmap

@@ -38,7 +38,7 @@ Public Class ShortcutKeyForm
 
     Private Sub ButtonOK_Click(sender As Object, e As EventArgs) Handles ButtonOK.Click
         Try
-            Dim iSelectedNumber As Integer = Modoki.Get_SelectedTableNumber(Modoki.EditedSettings)
+            Dim iSelectedNumber As Integer = Modoki.GetSelectedGroupIndex(Modoki.EditedSettings)
             If TextBoxShortCutKey.Text = "なし" Or String.IsNullOrEmpty(TextBoxShortCutKey.Text) Then
                 Modoki.HookWindow.ShortCutKey = ""
             Else
@@ -47,17 +47,17 @@ Public Class ShortcutKeyForm
                 If Modoki.HookWindow.ShortCutKey.IndexOf("[Alt]") = -1 AndAlso
                     Modoki.HookWindow.ShortCutKey.IndexOf("[Ctrl]") = -1 AndAlso
                     Modoki.HookWindow.ShortCutKey.IndexOf("[Shift]") = -1 Then
-                    Modoki.DialogHelper.Show(Modoki.Config.Global_Text(202), MessageBoxIcon.Error)
+                    Modoki.DialogHelper.ShowMessage(Modoki.Config.GetMessage(202), MessageBoxIcon.Error)
                     ' DialogResult None keeps the dialog open so the user can try another key.
                     Me.DialogResult = DialogResult.None
                     TextBoxShortCutKey.Focus()
                     Exit Sub
                 End If
-                For l As Integer = 0 To Modoki.EditedSettings.Tables(iSelectedNumber).ShortCutKey.Length - 1
+                For l As Integer = 0 To Modoki.EditedSettings.Groups(iSelectedNumber).ShortCutKeys.Length - 1
                     ' The entry being edited is skipped, so keeping its own current shortcut is
                     ' not refused as a duplicate.
-                    If Modoki.EditedSettings.Tables(iSelectedNumber).ShortCutKey(l) = Modoki.HookWindow.ShortCutKey And Not l = Modoki.DataGridViewSettingArea.CurrentRow.Index Then
-                        Modoki.DialogHelper.Show(Modoki.Config.Global_Text(205), MessageBoxIcon.Error)
+                    If Modoki.EditedSettings.Groups(iSelectedNumber).ShortCutKeys(l) = Modoki.HookWindow.ShortCutKey And Not l = Modoki.DataGridViewSettingArea.CurrentRow.Index Then
+                        Modoki.DialogHelper.ShowMessage(Modoki.Config.GetMessage(205), MessageBoxIcon.Error)
                         Me.DialogResult = DialogResult.None
                         TextBoxShortCutKey.Focus()
                         Exit Sub

@@ -568,8 +568,8 @@ Public Class WinApi
             'ショートカットを保存
             shortcut.Save()
 
-            'COMオブジェクトを解放
-            Marshal.ReleaseComObject(shortcut)
+            'COMオブジェクトを解放 (a stand-in object is not COM, and Mono refuses to release it)
+            If Marshal.IsComObject(shortcut) Then Marshal.ReleaseComObject(shortcut)
             ret_bool = True
         Catch ex As Exception
             ret_bool = False
