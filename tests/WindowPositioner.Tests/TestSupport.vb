@@ -57,6 +57,27 @@ Friend Module TestSupport
         Return form
     End Function
 
+    ''' <summary>Starts the program on a new folder whose main file holds the given lines.</summary>
+    Friend Function StartWithSettings(ParamArray parts As String()()) As SettingsForm
+        Return Restart(StartProgram(), parts.SelectMany(Function(part) part).ToArray())
+    End Function
+
+    ''' <summary>Ends the program's forms and starts it again on the same folder, first writing
+    ''' the main file when lines are given.</summary>
+    Friend Function Restart(form As SettingsForm, ParamArray lines As String()) As SettingsForm
+        Dim home As String = IO.Path.GetDirectoryName(MainFile(form))
+        If lines.Length > 0 Then WriteSettings(MainFile(form), lines)
+        CloseAll()
+        Return StartProgram(home)
+    End Function
+
+    ''' <summary>The main-file lines of item index of a group.</summary>
+    Friend Function Row(index As Integer, name As String, shortcut As String, width As Integer, height As Integer, x As Integer, y As Integer, processName As String) As String()
+        Dim n As String = index.ToString("00")
+        Return {"ST,AreaName" & n & "=" & name, "ST,ShortCutKey" & n & "=" & shortcut, "ST,SizeX" & n & "=" & width, "ST,SizeY" & n & "=" & height,
+                "ST,PosX" & n & "=" & x, "ST,PosY" & n & "=" & y, "ST,ProcessName" & n & "=" & processName}
+    End Function
+
     ''' <summary>Where the program keeps its main file for configHome.</summary>
     Friend Function MainFile(form As SettingsForm) As String
         Return form.Scale.EnvironmentFilePath
