@@ -78,6 +78,12 @@ Friend Module TestSupport
                 "ST,PosX" & n & "=" & x, "ST,PosY" & n & "=" & y, "ST,ProcessName" & n & "=" & processName}
     End Function
 
+    ''' <summary>Opens the settings window with a right click on the floating button.</summary>
+    Friend Sub OpenSettings(form As SettingsForm)
+        ClickOn(FloatingButton().ButtonRun, 3)
+        Assert.True(WaitUntil(Function() form.Visible), "the settings window did not open")
+    End Sub
+
     ''' <summary>Where the program keeps its main file for configHome.</summary>
     Friend Function MainFile(form As SettingsForm) As String
         Return form.Scale.EnvironmentFilePath
