@@ -257,8 +257,8 @@ Partial Public Class SettingsForm
                 'Column0：設定名
                 EditedSettings.Groups(nameColumnIndex).AreaNames(loopRowIndex) = CStr(DataGridViewSettingArea.Rows(loopRowIndex).Cells(0).Value)
                 'Column1：ウィンドウ設定（横座標と縦座標）
-                If DataGridViewSettingArea.Rows(loopRowIndex).Cells(1).Value.Equals("-") Then
-                    '"-"が設定された場合は"99999"をセット XY値を除去
+                If DataGridViewSettingArea.Rows(loopRowIndex).Cells(1).Value.Equals(" - ") Then
+                    '" - "が設定された場合は"99999"をセット XY値を除去
                     EditedSettings.Groups(nameColumnIndex).PositionsX(loopRowIndex) = 99999   'X座標
                     EditedSettings.Groups(nameColumnIndex).PositionsY(loopRowIndex) = 99999   'Y座標
                 Else        'それ以外（座標と座標が入っていた場合）
@@ -286,8 +286,8 @@ Partial Public Class SettingsForm
                 End If
 
                 'Column2：ウィンドウ設定（幅と高さ）
-                If DataGridViewSettingArea.Rows(loopRowIndex).Cells(2).Value.Equals("-") Then
-                    '"-"が設定された場合は"0"をセット XY値を除去
+                If DataGridViewSettingArea.Rows(loopRowIndex).Cells(2).Value.Equals(" - ") Then
+                    '" - "が設定された場合は"0"をセット XY値を除去
                     EditedSettings.Groups(nameColumnIndex).SizesX(loopRowIndex) = 0                 '幅
                     EditedSettings.Groups(nameColumnIndex).SizesY(loopRowIndex) = 0                '高さ
                 Else        '数字が入っていた場合
