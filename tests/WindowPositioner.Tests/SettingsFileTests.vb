@@ -1,10 +1,6 @@
 ''' <summary>J1 and J9 saving and reading back, J10 the startup shortcut, through OK, Cancel and the load.</summary>
 Public Class SettingsFileTests
 
-    Private Shared Function Cells(form As SettingsForm) As String()
-        Return form.DataGridViewSettingArea.Rows.Cast(Of DataGridViewRow)().Select(Function(r) String.Join("|", r.Cells.Cast(Of DataGridViewCell)().Select(Function(c) CStr(c.Value)))).ToArray()
-    End Function
-
     <Fact>
     Public Sub WhatOkSavesIsThereAfterARestart()
         OnUi(Sub()

@@ -190,6 +190,27 @@ Friend Module TestSupport
         XDo("mousemove " & point.X & " " & point.Y & " click " & button)
     End Sub
 
+    ''' <summary>Clicks a cell of the settings list.</summary>
+    Friend Sub ClickCell(form As SettingsForm, column As Integer, row As Integer)
+        Dim grid As DataGridView = form.DataGridViewSettingArea
+        Dim cell As Rectangle = grid.GetCellDisplayRectangle(column, row, False)
+        Dim point As Point = grid.PointToScreen(New Point(cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2))
+        Pump(600)
+        XDo("mousemove " & point.X & " " & point.Y & " click 1")
+    End Sub
+
+    ''' <summary>A dialog step that moves the pointer over the dialog and types keys there.</summary>
+    Friend Sub TypeInto(dialog As Form, keys As String)
+        Dim centre As Point = dialog.PointToScreen(New Point(dialog.ClientSize.Width \ 2, 10))
+        XDo("mousemove " & centre.X & " " & centre.Y & " key " & keys)
+        Pump(300)
+    End Sub
+
+    ''' <summary>The texts of the settings list, one "|"-joined string a row.</summary>
+    Friend Function Cells(form As SettingsForm) As String()
+        Return form.DataGridViewSettingArea.Rows.Cast(Of DataGridViewRow)().Select(Function(r) String.Join("|", r.Cells.Cast(Of DataGridViewCell)().Select(Function(c) CStr(c.Value)))).ToArray()
+    End Function
+
     ''' <summary>Starts an xmessage window at x,y and waits until it is mapped.</summary>
     Friend Function StartTarget(x As Integer, y As Integer) As Process
         Dim target As Process = Process.Start(New ProcessStartInfo("xmessage", "-geometry +" & x & "+" & y & " target") With {.UseShellExecute = False})
