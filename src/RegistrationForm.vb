@@ -15,6 +15,18 @@ Public Class RegistrationForm
         End Set
     End Property
 
+    ''' <summary>
+    ''' The settings form ends this dialog by hiding it. Under Mono a modal form hidden that way
+    ''' cannot be shown modally again, so hiding it while modal closes it by DialogResult instead.
+    ''' </summary>
+    Protected Overrides Sub SetVisibleCore(value As Boolean)
+        If Not value AndAlso Me.Modal AndAlso Me.DialogResult = DialogResult.None Then
+            Me.DialogResult = DialogResult.Cancel
+        Else
+            MyBase.SetVisibleCore(value)
+        End If
+    End Sub
+
     Private Sub Registration_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         TextBoxSerial.Focus()
     End Sub
