@@ -19,17 +19,30 @@ Public Class StandbyTests
     Public Sub LeftClickRegistersTheShortcutsAndSpaceReleasesThem()
         OnUi(Sub()
                  Dim form As SettingsForm = StartWithSettings(Row(0, "r", CtrlShiftA, 0, 0, 99999, 99999, ""))
-                 Assert.True(KeyIsFree())
+                 Assert.True(KeyIsFree(), "free before")
                  ClickOn(FloatingButton().ButtonRun, 1)
-                 Assert.True(WaitUntil(Function() form.Scale.IsMultiProcess))
+                 Assert.True(WaitUntil(Function() form.Scale.IsMultiProcess), "standby after the click")
                  Assert.False(KeyIsFree())
                  Assert.Equal(waitColour, ButtonColour())
                  ' A click focuses the button where a window manager activates its window; here the test does.
                  FloatingButton().ButtonRun.Focus()
-                 XDo("key space")
-                 Assert.True(WaitUntil(Function() Not form.Scale.IsMultiProcess))
+                 XDo("windowfocus " & FloatingButton().Handle.ToInt64() & " key space")
+                 Assert.True(WaitUntil(Function() Not form.Scale.IsMultiProcess), "released by Space")
                  Assert.True(KeyIsFree())
                  Assert.NotEqual(waitColour, ButtonColour())
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheSettingsWindowReleasesTheShortcutsAndCancelInStandbyTakesThemBack()
+        OnUi(Sub()
+                 Dim form As SettingsForm = StartWithSettings({"BL,AutoWait=ON"}, Row(0, "r", CtrlShiftA, 0, 0, 99999, 99999, ""))
+                 Assert.False(KeyIsFree())
+                 OpenSettings(form)
+                 Assert.True(KeyIsFree())
+                 form.ButtonCancel.PerformClick()
+                 Assert.False(KeyIsFree())
+                 Assert.Equal(waitColour, ButtonColour())
              End Sub)
     End Sub
 
@@ -66,7 +79,7 @@ Public Class StandbyTests
                  Try
                      Dim form As SettingsForm = StartWithSettings({"BL,AutoWait=ON"}, Row(0, "r", CtrlShiftA, 500, 200, 400, 300, "xmessage"))
                      Dim own As Rectangle = WindowRect(TargetWindow(Process.GetCurrentProcess()))
-                     XDo("key ctrl+shift+a")
+                     XDo("windowfocus " & TargetWindow(target).ToInt64() & " key ctrl+shift+a")
                      Assert.True(WaitUntil(Function() WindowRect(TargetWindow(target)) = New Rectangle(400, 300, 500, 200)), WindowRect(TargetWindow(target)).ToString())
                      Assert.Equal(own, WindowRect(TargetWindow(Process.GetCurrentProcess())))
                  Finally

@@ -202,7 +202,7 @@ Friend Module TestSupport
     ''' <summary>A dialog step that moves the pointer over the dialog and types keys there.</summary>
     Friend Sub TypeInto(dialog As Form, keys As String)
         Dim centre As Point = dialog.PointToScreen(New Point(dialog.ClientSize.Width \ 2, 10))
-        XDo("mousemove " & centre.X & " " & centre.Y & " key " & keys)
+        XDo("mousemove " & centre.X & " " & centre.Y & " windowfocus " & dialog.Handle.ToInt64() & " key " & keys)
         Pump(300)
     End Sub
 
