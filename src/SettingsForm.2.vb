@@ -26,14 +26,14 @@ Partial Public Class SettingsForm
                     ElseIf Not Scale.IsMultiProcess Then
                         Scale.IsMultiProcess = True
                         Dim allHooked = True
-                        ' The loop below fills KeyCodes by TargetNames index, so the selected
-                        ' group needs no more TargetNames than AreaNames.
+                        ' The loop below fills KeyCodes by ShortCutKeys index, so the selected
+                        ' group needs no more ShortCutKeys than AreaNames.
                         ReDim Scale.KeyCodes(LoadedSettings.Groups(Scale.Transparency).AreaNames.Length - 1)
                         allHooked = True
                         For i As Integer = 0 To LoadedSettings.Groups(Scale.Transparency).ShortCutKeys.Length - 1
                             ' Each slot index doubles as its hook key.
                             Scale.KeyCodes(i) = CType(i, Int16)
-                            ' Empty target names still get a slot but no hook.
+                            ' Empty shortcuts still get a slot but no hook.
                             If Not String.IsNullOrEmpty(LoadedSettings.Groups(Scale.Transparency).ShortCutKeys(i)) Then
                                 If Not DialogHelper.SetHook(Scale.KeyCodes(i), LoadedSettings.Groups(Scale.Transparency).ShortCutKeys(i)) Then
                                     ' allHooked also marks the first failure, so the names join
@@ -47,7 +47,7 @@ Partial Public Class SettingsForm
                                 End If
                             End If
                         Next
-                        ' One failed target name per line follows message 203.
+                        ' One failed shortcut per line follows message 203.
                         If Not allHooked Then DialogHelper.ShowMessage(Config.GetMessage(203) + Environment.NewLine + failedNames, MessageBoxIcon.Error)
                         _magnetWindow.ButtonRun.BackgroundImage = ResourceAccessor.Wait.ToBitmap
                     End If
