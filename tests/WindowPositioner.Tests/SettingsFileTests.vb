@@ -125,11 +125,7 @@ Public Class ProgramTests
                  Dim start As New ProcessStartInfo("mono", IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "WindowPositioner.exe")) With {.UseShellExecute = False}
                  start.EnvironmentVariables("XDG_CONFIG_HOME") = home & "/cfg"
                  Dim probe As New Form()
-                 Dim keyIsFree As Func(Of Boolean) = Function()
-                                                         Dim free As Boolean = WinApi.RegisterHotKey(probe.Handle, 1, 6, CUInt(Keys.E))
-                                                         If free Then WinApi.UnregisterHotKey(probe.Handle, 1)
-                                                         Return free
-                                                     End Function
+                 Dim keyIsFree As Func(Of Boolean) = Function() ShortcutIsFree(probe.Handle, Keys.E)
                  Using program As Process = Process.Start(start)
                      Try
                          Assert.True(WaitUntil(Function() Not keyIsFree(), 20000), "the program did not take its shortcut")

@@ -10,9 +10,7 @@ Public Class StandbyTests
 
     ''' <summary>True when another window can take Ctrl+Shift+A, i.e. the program does not hold it.</summary>
     Private Function KeyIsFree() As Boolean
-        Dim free As Boolean = WinApi.RegisterHotKey(FloatingButton().Handle, 99, 6, CUInt(Keys.A))
-        If free Then WinApi.UnregisterHotKey(FloatingButton().Handle, 99)
-        Return free
+        Return ShortcutIsFree(FloatingButton().Handle, Keys.A)
     End Function
 
     <Fact>

@@ -84,6 +84,13 @@ Friend Module TestSupport
         Assert.True(WaitUntil(Function() form.Visible), "the settings window did not open")
     End Sub
 
+    ''' <summary>True when window can take Ctrl+Shift+key, i.e. no program holds that shortcut.</summary>
+    Friend Function ShortcutIsFree(window As IntPtr, key As Keys) As Boolean
+        Dim free As Boolean = WinApi.RegisterHotKey(window, 99, 6, CUInt(key))
+        If free Then WinApi.UnregisterHotKey(window, 99)
+        Return free
+    End Function
+
     ''' <summary>Where the program keeps its main file for configHome.</summary>
     Friend Function MainFile(form As SettingsForm) As String
         Return form.Scale.EnvironmentFilePath
