@@ -18,9 +18,9 @@ Partial Public Class SettingsForm
                 If Scale.PressedButton = MouseButtons.Left And Not Scale.IsStartupEnabled AndAlso Not Scale.IsWaitEnabled Then
                     If Scale.IsMultiProcess Then
                         Scale.IsMultiProcess = False
-                        ' Every slot whose code isn't 1 is passed to ReleaseHook.
+                        ' Every slot is passed to ReleaseHook.
                         For i As Integer = 0 To Scale.KeyCodes.Length - 1
-                            If Scale.KeyCodes(i) <> 1 Then DialogHelper.ReleaseHook(Scale.KeyCodes(i))
+                            DialogHelper.ReleaseHook(Scale.KeyCodes(i))
                         Next
                         _magnetWindow.ButtonRun.BackgroundImage = ResourceAccessor.Normal.ToBitmap
                     ElseIf Not Scale.IsMultiProcess Then
@@ -75,7 +75,7 @@ Partial Public Class SettingsForm
             If Scale.IsMultiProcess Then
                 Scale.IsMultiProcess = False
                 For i As Integer = 0 To Scale.KeyCodes.Length - 1
-                    If Scale.KeyCodes(i) <> 1 Then DialogHelper.ReleaseHook(Scale.KeyCodes(i))
+                    DialogHelper.ReleaseHook(Scale.KeyCodes(i))
                 Next
                 _magnetWindow.ButtonRun.BackgroundImage = ResourceAccessor.Normal.ToBitmap
             ElseIf Not Scale.IsMultiProcess Then
@@ -130,7 +130,7 @@ Partial Public Class SettingsForm
         ' End in Finally ends the process even if a hook release or Close throws.
         Try
             For i As Integer = 0 To Scale.KeyCodes.Length - 1
-                If Scale.KeyCodes(i) <> 1 Then DialogHelper.ReleaseHook(Scale.KeyCodes(i))
+                DialogHelper.ReleaseHook(Scale.KeyCodes(i))
             Next
             HookWindow.Close()
             LocationDialog.Close()

@@ -234,9 +234,7 @@ Partial Public Class SettingsForm
 				Me.Scale.DefaultPosition.Y = Me._magnetWindow.Location.Y
 			ElseIf Control.MouseButtons = MouseButtons.Right Then
 				For i As Integer = 0 To Me.Scale.KeyCodes.Length - 1
-					If Me.Scale.KeyCodes(i) <> 1 Then
-						Me.DialogHelper.ReleaseHook(Me.Scale.KeyCodes(i))
-					End If
+					Me.DialogHelper.ReleaseHook(Me.Scale.KeyCodes(i))
 				Next
 				Me._magnetWindow.ButtonRun.BackgroundImage = ResourceAccessor.Normal.ToBitmap
 				Call ScaleControlSizes(Nothing, Nothing)
