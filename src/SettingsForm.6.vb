@@ -136,9 +136,10 @@ Partial Public Class SettingsForm
         End If
     End Sub
 
-    ''' <summary>The floating button at its saved place and the settings window at its saved size.</summary>
+    ''' <summary>The floating button at its saved place (the spot a release is compared with) and the settings window at its saved size.</summary>
     Private Sub cF_FormBoundsSet(pos As Point, size As Size)
         _magnetWindow.Location = New Point(LoadedSettings.IconX, LoadedSettings.IconY)
+        Scale.DefaultPosition = _magnetWindow.Location
         Me.Size = New Size(LoadedSettings.FormWidth, LoadedSettings.FormHeight)
     End Sub
 

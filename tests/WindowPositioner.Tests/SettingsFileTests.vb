@@ -24,6 +24,10 @@ Public Class SettingsFileTests
                  Assert.Equal({"saved|120,   45| - |なし|デフォルト|削除"}, Cells(form))
                  Assert.Equal(New Point(300, 200), FloatingButton().Location)
                  Assert.Equal(New Size(900, 600), form.Size)
+                 ' A right click after a start opens the settings without moving the saved place.
+                 OpenSettings(form)
+                 form.ButtonOK.PerformClick()
+                 Assert.Contains("IN,IconPointX=300", IO.File.ReadAllLines(MainFile(form)))
              End Sub)
     End Sub
 
