@@ -312,7 +312,7 @@ Partial Public Class SettingsForm
                 End If
 
                 'Column3：キー割り当て
-                EditedSettings.Groups(nameColumnIndex).ShortCutKeys(loopRowIndex) = CStr(DataGridViewSettingArea.Rows(loopRowIndex).Cells(3).Value)
+                EditedSettings.Groups(nameColumnIndex).ShortCutKeys(loopRowIndex) = Replace(CStr(DataGridViewSettingArea.Rows(loopRowIndex).Cells(3).Value), "なし", "")
 
                 'Column4：プロセス名
                 EditedSettings.Groups(nameColumnIndex).ProcessNames(loopRowIndex) = Replace(CStr(DataGridViewSettingArea.Rows(loopRowIndex).Cells(4).Value), DefaultGroupName, "")

@@ -31,7 +31,7 @@ Public Class RowsTests
     <Fact>
     Public Sub SortingAColumnKeepsEachRowsValuesWithIt()
         OnUi(Sub()
-                 Dim form As SettingsForm = StartWithSettings(Row(0, "placed", "[Ctrl]+A", 0, 0, 10, 20, "xmessage"), Row(1, "unplaced", "[Ctrl]+B", 300, 200, 99999, 99999, ""))
+                 Dim form As SettingsForm = StartWithSettings(Row(0, "placed", "[Ctrl]+A", 0, 0, 10, 20, "xmessage"), Row(1, "unplaced", "", 300, 200, 99999, 99999, ""))
                  OpenSettings(form)
                  form.DataGridViewSettingArea.Sort(form.colLocation, ComponentModel.ListSortDirection.Ascending)
                  With form.EditedSettings.Groups(0)
@@ -39,7 +39,7 @@ Public Class RowsTests
                      Assert.Equal({99999, 10}, .PositionsX)
                      Assert.Equal({99999, 20}, .PositionsY)
                      Assert.Equal({300, 0}, .SizesX)
-                     Assert.Equal({"[Ctrl]+B", "[Ctrl]+A"}, .ShortCutKeys)
+                     Assert.Equal({"", "[Ctrl]+A"}, .ShortCutKeys)
                      Assert.Equal({"", "xmessage"}, .ProcessNames)
                  End With
              End Sub)
