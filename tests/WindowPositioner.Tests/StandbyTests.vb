@@ -8,9 +8,9 @@ Public Class StandbyTests
         Return CType(FloatingButton().ButtonRun.BackgroundImage, Bitmap).GetPixel(16, 16).ToArgb()
     End Function
 
-    ''' <summary>True when another window can take Ctrl+Shift+A, i.e. the program does not hold it.</summary>
-    Private Function KeyIsFree() As Boolean
-        Return ShortcutIsFree(FloatingButton().Handle, Keys.A)
+    ''' <summary>True when another window can take Ctrl+Shift+key, i.e. the program does not hold it.</summary>
+    Private Function KeyIsFree(Optional key As Keys = Keys.A) As Boolean
+        Return ShortcutIsFree(FloatingButton().Handle, key)
     End Function
 
     <Fact>
@@ -26,13 +26,13 @@ Public Class StandbyTests
                  FloatingButton().ButtonRun.Focus()
                  XDo("windowfocus " & FloatingButton().Handle.ToInt64() & " key space")
                  Assert.True(WaitUntil(Function() Not form.Scale.IsMultiProcess), "released by Space")
-                 Assert.True(KeyIsFree() AndAlso ShortcutIsFree(FloatingButton().Handle, Keys.B), "both released by Space")
+                 Assert.True(KeyIsFree() AndAlso KeyIsFree(Keys.B), "both released by Space")
                  Assert.NotEqual(waitColour, ButtonColour())
                  ClickOn(FloatingButton().ButtonRun, 1)
                  Assert.True(WaitUntil(Function() form.Scale.IsMultiProcess), "standby again")
                  ClickOn(FloatingButton().ButtonRun, 1)
                  Assert.True(WaitUntil(Function() Not form.Scale.IsMultiProcess), "released by a click")
-                 Assert.True(KeyIsFree() AndAlso ShortcutIsFree(FloatingButton().Handle, Keys.B), "both released by a click")
+                 Assert.True(KeyIsFree() AndAlso KeyIsFree(Keys.B), "both released by a click")
              End Sub)
     End Sub
 
@@ -42,7 +42,7 @@ Public Class StandbyTests
                  Dim form As SettingsForm = StartWithSettings({"BL,AutoWait=ON"}, Row(0, "r", CtrlShiftA, 0, 0, 99999, 99999, ""), Row(1, "b", "[Ctrl]+[Shift]+B", 0, 0, 99999, 99999, ""))
                  Assert.False(KeyIsFree())
                  OpenSettings(form)
-                 Assert.True(KeyIsFree() AndAlso ShortcutIsFree(FloatingButton().Handle, Keys.B))
+                 Assert.True(KeyIsFree() AndAlso KeyIsFree(Keys.B))
                  form.ButtonCancel.PerformClick()
                  Assert.False(KeyIsFree())
                  Assert.Equal(waitColour, ButtonColour())
