@@ -847,9 +847,6 @@ Public Class AreaSetForm
                             Exit Sub
                     End Select
 
-                    'TextBoxの変更処理中フラグを解除
-                    Me.changeWidthNowTextBoxSizeXTextChanged = False
-                    Me.changeHeightNowTextBoxSizeYTextChanged = False
                 Case Else
                     '無処理
             End Select
@@ -858,6 +855,12 @@ Public Class AreaSetForm
             ProcessDialogKey(e.KeyData)
         Catch ex As Exception
             '例外は無視する
+        Finally
+            ' Also after an arrow key whose clamped size leaves the form as it was, so no Resize
+            ' clears the flags.
+            'TextBoxの変更処理中フラグを解除
+            Me.changeWidthNowTextBoxSizeXTextChanged = False
+            Me.changeHeightNowTextBoxSizeYTextChanged = False
         End Try
     End Sub
 

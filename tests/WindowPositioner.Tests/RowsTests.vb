@@ -102,6 +102,25 @@ Public Class RowsTests
              End Sub)
     End Sub
 
+    ''' <summary>An arrow key at a frame below the dialog's minimum leaves the form's size as it
+    ''' was; a width pasted into the box afterwards is still the one OK stores.</summary>
+    <Fact>
+    Public Sub ASizeChangedAfterAnArrowKeyAtTheSmallFrameIsTheOneStored()
+        OnUi(Sub()
+                 Dim form As SettingsForm = StartWithSettings(Row(0, "r", "", 200, 150, 99999, 99999, ""))
+                 OpenSettings(form)
+                 WithDialogs(Sub() ClickCell(form, SizeColumn, 0),
+                             Sub(dialog)
+                                 TypeInto(dialog, "Right")
+                                 Assert.Equal("201", form.LocationDialog.TextBoxSizeWidth.Text)
+                                 form.LocationDialog.TextBoxSizeWidth.SelectAll()
+                                 form.LocationDialog.TextBoxSizeWidth.SelectedText = "250"
+                                 form.LocationDialog.ButtonOK.PerformClick()
+                             End Sub)
+                 Assert.Equal(250, form.EditedSettings.Groups(0).SizesX(0))
+             End Sub)
+    End Sub
+
     ''' <summary>A key without modifier (202) and another row's key (205) are refused; None clears.</summary>
     <Fact>
     Public Sub TheShortcutDialogStoresAModifiedKeyOnly()
