@@ -193,6 +193,7 @@ Partial Public Class SettingsForm
             If DataGridViewSettingArea.Rows.Count >= 64 Then
                 ' 上限に達しているので、追加できない旨のダイアログを表示
                 DialogHelper.ShowMessage(Config.GetMessage(305), MessageBoxIcon.Warning)
+                Exit Sub
             End If
 
             ' 位置設定追加

@@ -28,6 +28,19 @@ Public Class RowsTests
              End Sub)
     End Sub
 
+    ''' <summary>At 64 rows, New shows 305 and adds nothing.</summary>
+    <Fact>
+    Public Sub NewIsRefusedAtSixtyFourRows()
+        OnUi(Sub()
+                 Dim form As SettingsForm = StartWithSettings(Enumerable.Range(0, 64).Select(Function(i) Row(i, "r" & i, "", 0, 0, 99999, 99999, "")).ToArray())
+                 OpenSettings(form)
+                 WithDialogs(Sub() form.ButtonNew.PerformClick(), Reply())
+                 Assert.Equal({form.Config.GetMessage(305)}, Messages)
+                 Assert.Equal(64, form.DataGridViewSettingArea.Rows.Count)
+                 Assert.Equal(64, form.EditedSettings.Groups(0).AreaNames.Length)
+             End Sub)
+    End Sub
+
     <Fact>
     Public Sub SortingAColumnKeepsEachRowsValuesWithIt()
         OnUi(Sub()
