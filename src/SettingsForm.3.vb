@@ -40,23 +40,23 @@ Partial Public Class SettingsForm
                 New Point(
                     CInt(tmpSize.Width * Scale.ScaleFactor),
                     CInt(tmpSize.Height * Scale.ScaleFactor))
-            tmpSize = CheckBoxStartup.Size
+            tmpSize = CheckBoxAutoWait.Size
             CheckBoxAutoWait.Size =
                 New Point(
                     CInt(tmpSize.Width * Scale.ScaleFactor),
                     CInt(tmpSize.Height * Scale.ScaleFactor))
-            tmpSize = CheckBoxStartup.Size
+            tmpSize = CheckBoxStatusRelease.Size
             CheckBoxStatusRelease.Size =
                 New Point(
                     CInt(tmpSize.Width * Scale.ScaleFactor),
                     CInt(tmpSize.Height * Scale.ScaleFactor))
-            tmpSize = CheckBoxStartup.Size
+            tmpSize = CheckBoxMultiProc.Size
             CheckBoxMultiProc.Size =
                 New Point(
                     CInt(tmpSize.Width * Scale.ScaleFactor),
                     CInt(tmpSize.Height * Scale.ScaleFactor))
 
-            tmpSize = LabelStartOption.Size
+            tmpSize = LabelPositionSettingList.Size
             LabelPositionSettingList.Size =
                 New Point(
                     CInt(tmpSize.Width * Scale.ScaleFactor),
