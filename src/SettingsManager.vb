@@ -320,10 +320,9 @@ Public Class SettingsManager
                     End If
                     'デフォルト固定の場合は次を参照
                     If (groupIndex <= 0) OrElse (Not target.GroupNames(groupIndex).Equals(DefaultGroupName)) Then
-                        If (target.Groups(groupIndex).AreaNames IsNot Nothing) Then
-                            'AP数
-                            savedCount += 1
-                        End If
+                        ' Every group counted here is stored by step 3, with or without items.
+                        'AP数
+                        savedCount += 1
                     End If
                 Next
                 '２．渡されたデータ内の保存データが非選択のデータと管理用データを含むデータ数を初期化しておく
