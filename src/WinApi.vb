@@ -123,7 +123,7 @@ Public Class WinApi
     Friend Declare Function GlobalFindAtom Lib "kernel32" (ByVal lpString As String) As Short
 
     <DllImport("psapi.dll")>
-    Friend Shared Function GetModuleFileNameEx(ByVal hProcess As IntPtr, ByVal hModule As IntPtr, ByRef lpBaseName As StringBuilder, ByVal nSize As UInteger) As UInteger
+    Friend Shared Function GetModuleFileNameEx(ByVal hProcess As IntPtr, ByVal hModule As IntPtr, ByVal lpBaseName As StringBuilder, ByVal nSize As UInteger) As UInteger
     End Function
 
     ''' <summary>
@@ -480,8 +480,8 @@ Public Class WinApi
             '文字列をバイト型配列に変換
             Dim data As Byte() = System.Text.Encoding.UTF8.GetBytes(body)
 
-            '書き込むファイルが既に存在している場合は、上書きする
-            Using fs As FileStream = New FileStream(path, FileMode.OpenOrCreate, FileAccess.Write, FileShare.Write)
+            '書き込むファイルが既に存在している場合は、上書きする（追記では末尾に書き足す）
+            Using fs As FileStream = New FileStream(path, If(append, FileMode.Append, FileMode.OpenOrCreate), FileAccess.Write, FileShare.Write)
 
                 'バイト型配列を書き込む
                 fs.Write(data, 0, data.Length)
@@ -512,8 +512,8 @@ Public Class WinApi
                 File.Delete(path)
             End If
 
-            '書き込むファイルが既に存在している場合は、上書きする
-            Using fs As FileStream = New FileStream(path, FileMode.OpenOrCreate, FileAccess.Write, FileShare.Write)
+            '書き込むファイルが既に存在している場合は、上書きする（追記では末尾に書き足す）
+            Using fs As FileStream = New FileStream(path, If(append, FileMode.Append, FileMode.OpenOrCreate), FileAccess.Write, FileShare.Write)
 
                 'バイト型配列を書き込む
                 fs.Write(body, 0, body.Length)
@@ -544,7 +544,7 @@ Public Class WinApi
         Dim ret_bool = False
 
         Try
-            File.Delete(link_path & shortcutName & ".lnk")
+            File.Delete(link_path & System.IO.Path.DirectorySeparatorChar & shortcutName & ".lnk")
             'ショートカットの作成
             Dim shortcut As IWshRuntimeLibrary.IWshShortcut
             ' Nothing is written to disk until Save is called.
@@ -853,7 +853,7 @@ Public Class WinApi
         Public wParam As IntPtr
         Public lParam As IntPtr
         Public time As UInteger
-        Public pt As Int64Pair
+        Public pt As Point
     End Structure
 
     Friend Structure LayoutFlags
@@ -873,6 +873,7 @@ Public Class WinApi
         Public flags As ShellFileFlags
     End Structure
 
+    <StructLayout(LayoutKind.Sequential, CharSet:=CharSet.Auto)>
     Friend Structure ShellFileInfo
         ''' <summary>
         ''' When SHGetFileInfo is asked for an icon, the handle placed here must be freed with
