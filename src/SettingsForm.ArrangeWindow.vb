@@ -67,14 +67,14 @@ Partial Public Class SettingsForm
             data.Title = proc.ProcessName
             ' A non-empty process name for the slot selects matching by name. An empty one falls
             ' through to matching only the foreground window.
-            If Not String.IsNullOrEmpty(Owner.LoadedSettings.Groups(Owner.Scale.Transparency).ProcessNames(Owner.Scale.SelectedIndex)) Then
+            If Not String.IsNullOrEmpty(Owner.LoadedSettings.Groups(Owner.Scale.SelectedGroupIndex).ProcessNames(Owner.Scale.HotkeyRow)) Then
                 ProcessListed = True
-                If Owner.LoadedSettings.Groups(Owner.Scale.Transparency).ProcessNames(Owner.Scale.SelectedIndex) = data.Title Then
+                If Owner.LoadedSettings.Groups(Owner.Scale.SelectedGroupIndex).ProcessNames(Owner.Scale.HotkeyRow) = data.Title Then
                     data.TitleBuffer.Clear()
                     WinApi.GetClassName(data.WindowHandle, data.TitleBuffer, data.TitleBuffer.Capacity)
                     ' Class names are compared exactly, so only windows whose class is listed are
                     ' skipped.
-                    For Each className As String In Owner.Scale.SystemWindowClasses
+                    For Each className As String In Owner.Scale.ExcludedClassNames
                         If data.TitleBuffer.ToString() = className Then
                             data.IsEnabled = False
                             ThreadContext.Value = data
@@ -104,7 +104,7 @@ Partial Public Class SettingsForm
                 End If
             ElseIf Not IsNothing(ForegroundHandle) AndAlso ForegroundHandle = data.WindowHandle Then
                 WinApi.GetClassName(data.WindowHandle, data.TitleBuffer, data.TitleBuffer.Capacity)
-                For Each processName As String In Owner.Scale.TrayMenuNames
+                For Each processName As String In Owner.Scale.ExcludedProcessNames
                     If proc.ProcessName = processName Then
                         data.IsEnabled = False
                         ThreadContext.Value = data
@@ -130,7 +130,7 @@ Partial Public Class SettingsForm
             If data.IsEnabled Then
                 ' Width and height both 0 keep the window's current size. IsTopMost records
                 ' whether the saved size is used instead.
-                If Owner.LoadedSettings.Groups(Owner.Scale.Transparency).SizesX(Owner.Scale.SelectedIndex) = 0 And Owner.LoadedSettings.Groups(Owner.Scale.Transparency).SizesY(Owner.Scale.SelectedIndex) = 0 Then
+                If Owner.LoadedSettings.Groups(Owner.Scale.SelectedGroupIndex).SizesX(Owner.Scale.HotkeyRow) = 0 And Owner.LoadedSettings.Groups(Owner.Scale.SelectedGroupIndex).SizesY(Owner.Scale.HotkeyRow) = 0 Then
                     data.IsTopMost = False
                     data.Info = Nothing
                     If WinApi.GetWindowRect(data.WindowHandle, data.Info) Then
@@ -142,8 +142,8 @@ Partial Public Class SettingsForm
                     End If
                 Else
                     data.IsTopMost = True
-                    data.Index = Owner.LoadedSettings.Groups(Owner.Scale.Transparency).SizesX(Owner.Scale.SelectedIndex)
-                    data.Count = Owner.LoadedSettings.Groups(Owner.Scale.Transparency).SizesY(Owner.Scale.SelectedIndex)
+                    data.Index = Owner.LoadedSettings.Groups(Owner.Scale.SelectedGroupIndex).SizesX(Owner.Scale.HotkeyRow)
+                    data.Count = Owner.LoadedSettings.Groups(Owner.Scale.SelectedGroupIndex).SizesY(Owner.Scale.HotkeyRow)
                     ' A maximized window is restored so the saved size can take effect.
                     If WinApi.IsZoomed(data.WindowHandle) Then
                         WinApi.ShowWindow(data.WindowHandle, 9)
@@ -151,7 +151,7 @@ Partial Public Class SettingsForm
                 End If
                 ' Left and top both 99999 keep the window's current position. IsVisible records
                 ' whether the saved position is used.
-                If Owner.LoadedSettings.Groups(Owner.Scale.Transparency).PositionsX(Owner.Scale.SelectedIndex) = 99999 And Owner.LoadedSettings.Groups(Owner.Scale.Transparency).PositionsY(Owner.Scale.SelectedIndex) = 99999 Then
+                If Owner.LoadedSettings.Groups(Owner.Scale.SelectedGroupIndex).PositionsX(Owner.Scale.HotkeyRow) = 99999 And Owner.LoadedSettings.Groups(Owner.Scale.SelectedGroupIndex).PositionsY(Owner.Scale.HotkeyRow) = 99999 Then
                     data.IsVisible = False
                     data.Info = Nothing
                     If WinApi.GetWindowRect(data.WindowHandle, data.Info) Then
@@ -163,8 +163,8 @@ Partial Public Class SettingsForm
                     End If
                 Else
                     data.IsVisible = True
-                    data.LeftPosition = Owner.LoadedSettings.Groups(Owner.Scale.Transparency).PositionsX(Owner.Scale.SelectedIndex)
-                    data.TopPosition = Owner.LoadedSettings.Groups(Owner.Scale.Transparency).PositionsY(Owner.Scale.SelectedIndex)
+                    data.LeftPosition = Owner.LoadedSettings.Groups(Owner.Scale.SelectedGroupIndex).PositionsX(Owner.Scale.HotkeyRow)
+                    data.TopPosition = Owner.LoadedSettings.Groups(Owner.Scale.SelectedGroupIndex).PositionsY(Owner.Scale.HotkeyRow)
                     If WinApi.IsZoomed(data.WindowHandle) Then
                         WinApi.ShowWindow(data.WindowHandle, 9)
                     End If

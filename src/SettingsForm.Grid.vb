@@ -70,14 +70,14 @@ Partial Public Class SettingsForm
                                 EditedSettings.Groups(nameColumnIndex).PositionsX(e.RowIndex) = LocationDialog.LocationX
                                 EditedSettings.Groups(nameColumnIndex).PositionsY(e.RowIndex) = LocationDialog.LocationY
                                 ' データ変更フラグON メモリーとGridView（直接変更したデータ）を同期化
-                                Scale.ShowHints = True
+                                Scale.IsEdited = True
 
                             ElseIf myReturn = Windows.Forms.DialogResult.No Then
                                 '値を初期化
                                 EditedSettings.Groups(nameColumnIndex).PositionsX(e.RowIndex) = 99999
                                 EditedSettings.Groups(nameColumnIndex).PositionsY(e.RowIndex) = 99999
                                 ' データ変更フラグON メモリーとGridView（直接変更したデータ）を同期化
-                                Scale.ShowHints = True
+                                Scale.IsEdited = True
                             End If
 
                             ' 99999 in both X and Y means no position and shows " - ". If only one
@@ -136,14 +136,14 @@ Partial Public Class SettingsForm
                                 EditedSettings.Groups(nameColumnIndex).SizesX(e.RowIndex) = LocationDialog.ResultWidth
                                 EditedSettings.Groups(nameColumnIndex).SizesY(e.RowIndex) = LocationDialog.ResultHeight
                                 ' データ変更フラグON メモリーとGridView（直接変更したデータ）を同期化
-                                Scale.ShowHints = True
+                                Scale.IsEdited = True
 
                             ElseIf myReturn = Windows.Forms.DialogResult.No Then
                                 '値を初期化
                                 EditedSettings.Groups(nameColumnIndex).SizesX(e.RowIndex) = 0
                                 EditedSettings.Groups(nameColumnIndex).SizesY(e.RowIndex) = 0
                                 ' データ変更フラグON メモリーとGridView（直接変更したデータ）を同期化
-                                Scale.ShowHints = True
+                                Scale.IsEdited = True
                             End If
                             ' A size of 0 by 0 means no size and shows " - ". Width 800 and height
                             ' 600 give "800,  600".
@@ -170,12 +170,12 @@ Partial Public Class SettingsForm
                                 'OK
                                 EditedSettings.Groups(nameColumnIndex).ShortCutKeys(e.RowIndex) = HookWindow.ShortCutKey
                                 ' データ変更フラグON メモリーとGridView（直接変更したデータ）を同期化
-                                Scale.ShowHints = True
+                                Scale.IsEdited = True
 
                             ElseIf myReturn = Windows.Forms.DialogResult.No Then
                                 EditedSettings.Groups(nameColumnIndex).ShortCutKeys(e.RowIndex) = ""
                                 ' データ変更フラグON メモリーとGridView（直接変更したデータ）を同期化
-                                Scale.ShowHints = True
+                                Scale.IsEdited = True
                             End If
 
                             ' Runs for every dialog result, including cancel, so message 204 also
@@ -194,14 +194,14 @@ Partial Public Class SettingsForm
                             Me.DataGridViewSettingArea.Enabled = False '同じセルをダブルクリックされないようグリッドビューをロック
                             ' Nothing in this handler re-enables the grid or the form. That is
                             ' left to whatever runs after TimerClickProcess starts.
-                            Scale.IsDebugMode = False        'プロセス名取得完了フラグOFF
-                            ' ActiveGroupIndex receives the clicked row index. The process name at
+                            Scale.IsProcessPicked = False        'プロセス名取得完了フラグOFF
+                            ' ProcessPickRow receives the clicked row index. The process name at
                             ' that row is cleared and its column 4 cell shows ActiveStatusText
                             ' before the timer starts, so the row holds an empty name until a new
                             ' one is stored.
-                            Scale.ActiveGroupIndex = e.RowIndex
-                            EditedSettings.Groups(nameColumnIndex).ProcessNames(Scale.ActiveGroupIndex) = ""
-                            DataGridViewSettingArea.Rows(Scale.ActiveGroupIndex).Cells(4).Value = ActiveStatusText
+                            Scale.ProcessPickRow = e.RowIndex
+                            EditedSettings.Groups(nameColumnIndex).ProcessNames(Scale.ProcessPickRow) = ""
+                            DataGridViewSettingArea.Rows(Scale.ProcessPickRow).Cells(4).Value = ActiveStatusText
                             Me.Enabled = False '他操作ロック
                             TimerClickProcess.Start()
 
@@ -232,7 +232,7 @@ Partial Public Class SettingsForm
                                     DialogHelper.RemoveArrayElement(e.RowIndex, EditedSettings.Groups(nameColumnIndex).ProcessNames)
 
                                     ' データ変更フラグON メモリーとGridView（直接変更したデータ）を同期化
-                                    Scale.ShowHints = True
+                                    Scale.IsEdited = True
                                 End If
                             End If
                         End If
@@ -331,7 +331,7 @@ Partial Public Class SettingsForm
             '名称が編集されていたら設定変更したとみなす
             If e.ColumnIndex = 0 Then
                 '[データ変更フラグ]ON
-                Scale.ShowHints = True
+                Scale.IsEdited = True
             End If
         Catch ex As Exception
         End Try

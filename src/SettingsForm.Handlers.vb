@@ -11,37 +11,37 @@ Partial Public Class SettingsForm
             ' button snaps back and toggles. Anything farther is a drag and becomes the new spot.
             ' Example: saved (100,200), released at (108,195), so it toggles; released at
             ' (115,200), so it moves.
-            If Math.Abs(_magnetWindow.Location.X - Scale.DefaultPosition.X) <= 10 And Math.Abs(_magnetWindow.Location.Y - Scale.DefaultPosition.Y) <= 10 Then
-                _magnetWindow.Location = New Point(Scale.DefaultPosition.X, Scale.DefaultPosition.Y)
-                ' Toggling needs the left button, with neither IsStartupEnabled nor IsWaitEnabled
+            If Math.Abs(_magnetWindow.Location.X - Scale.ButtonPosition.X) <= 10 And Math.Abs(_magnetWindow.Location.Y - Scale.ButtonPosition.Y) <= 10 Then
+                _magnetWindow.Location = New Point(Scale.ButtonPosition.X, Scale.ButtonPosition.Y)
+                ' Toggling needs the left button, with neither IsSettingsShown nor IsWaitEnabled
                 ' set.
-                If Scale.PressedButton = MouseButtons.Left And Not Scale.IsStartupEnabled AndAlso Not Scale.IsWaitEnabled Then
-                    If Scale.IsMultiProcess Then
-                        Scale.IsMultiProcess = False
+                If Scale.PressedButton = MouseButtons.Left And Not Scale.IsSettingsShown AndAlso Not Scale.IsWaitEnabled Then
+                    If Scale.IsWaiting Then
+                        Scale.IsWaiting = False
                         ' Every slot is passed to ReleaseHook.
                         For i As Integer = 0 To Scale.KeyCodes.Length - 1
                             DialogHelper.ReleaseHook(Scale.KeyCodes(i))
                         Next
                         _magnetWindow.ButtonRun.BackgroundImage = ResourceAccessor.Normal.ToBitmap
-                    ElseIf Not Scale.IsMultiProcess Then
-                        Scale.IsMultiProcess = True
+                    ElseIf Not Scale.IsWaiting Then
+                        Scale.IsWaiting = True
                         Dim allHooked = True
                         ' The loop below fills KeyCodes by ShortCutKeys index, so the selected
                         ' group needs no more ShortCutKeys than AreaNames.
-                        ReDim Scale.KeyCodes(LoadedSettings.Groups(Scale.Transparency).AreaNames.Length - 1)
+                        ReDim Scale.KeyCodes(LoadedSettings.Groups(Scale.SelectedGroupIndex).AreaNames.Length - 1)
                         allHooked = True
-                        For i As Integer = 0 To LoadedSettings.Groups(Scale.Transparency).ShortCutKeys.Length - 1
+                        For i As Integer = 0 To LoadedSettings.Groups(Scale.SelectedGroupIndex).ShortCutKeys.Length - 1
                             ' Each slot index doubles as its hook key.
                             Scale.KeyCodes(i) = CType(i, Int16)
                             ' Empty shortcuts still get a slot but no hook.
-                            If Not String.IsNullOrEmpty(LoadedSettings.Groups(Scale.Transparency).ShortCutKeys(i)) Then
-                                If Not DialogHelper.SetHook(Scale.KeyCodes(i), LoadedSettings.Groups(Scale.Transparency).ShortCutKeys(i)) Then
+                            If Not String.IsNullOrEmpty(LoadedSettings.Groups(Scale.SelectedGroupIndex).ShortCutKeys(i)) Then
+                                If Not DialogHelper.SetHook(Scale.KeyCodes(i), LoadedSettings.Groups(Scale.SelectedGroupIndex).ShortCutKeys(i)) Then
                                     ' allHooked also marks the first failure, so the names join
                                     ' with newlines and no leading break.
                                     If allHooked Then
-                                        failedNames = LoadedSettings.Groups(Scale.Transparency).ShortCutKeys(i)
+                                        failedNames = LoadedSettings.Groups(Scale.SelectedGroupIndex).ShortCutKeys(i)
                                     Else
-                                        failedNames = failedNames & Environment.NewLine & LoadedSettings.Groups(Scale.Transparency).ShortCutKeys(i)
+                                        failedNames = failedNames & Environment.NewLine & LoadedSettings.Groups(Scale.SelectedGroupIndex).ShortCutKeys(i)
                                     End If
                                     allHooked = False
                                 End If
@@ -55,8 +55,8 @@ Partial Public Class SettingsForm
             Else
                 ' The drag position goes into EditedSettings too, so OK persists it and Cancel
                 ' drops it.
-                Scale.DefaultPosition.X = MousePosition.X
-                Scale.DefaultPosition.Y = MousePosition.Y
+                Scale.ButtonPosition.X = MousePosition.X
+                Scale.ButtonPosition.Y = MousePosition.Y
                 EditedSettings.IconX = MousePosition.X
                 EditedSettings.IconY = MousePosition.Y
             End If
@@ -72,21 +72,21 @@ Partial Public Class SettingsForm
     Private Sub OnRunButtonKeyPress(sender As Object, e As KeyPressEventArgs)
         ' Space toggles like a left click, but the failure message lists no names.
         If e.KeyChar = Space(1) AndAlso Not Scale.IsWaitEnabled Then
-            If Scale.IsMultiProcess Then
-                Scale.IsMultiProcess = False
+            If Scale.IsWaiting Then
+                Scale.IsWaiting = False
                 For i As Integer = 0 To Scale.KeyCodes.Length - 1
                     DialogHelper.ReleaseHook(Scale.KeyCodes(i))
                 Next
                 _magnetWindow.ButtonRun.BackgroundImage = ResourceAccessor.Normal.ToBitmap
-            ElseIf Not Scale.IsMultiProcess Then
-                Scale.IsMultiProcess = True
+            ElseIf Not Scale.IsWaiting Then
+                Scale.IsWaiting = True
                 Dim allHooked = True
-                ReDim Scale.KeyCodes(LoadedSettings.Groups(Scale.Transparency).AreaNames.Length - 1)
+                ReDim Scale.KeyCodes(LoadedSettings.Groups(Scale.SelectedGroupIndex).AreaNames.Length - 1)
                 allHooked = True
-                For i As Integer = 0 To LoadedSettings.Groups(Scale.Transparency).ShortCutKeys.Length - 1
+                For i As Integer = 0 To LoadedSettings.Groups(Scale.SelectedGroupIndex).ShortCutKeys.Length - 1
                     Scale.KeyCodes(i) = CType(i, Int16)
-                    If Not String.IsNullOrEmpty(LoadedSettings.Groups(Scale.Transparency).ShortCutKeys(i)) Then
-                        If Not DialogHelper.SetHook(Scale.KeyCodes(i), LoadedSettings.Groups(Scale.Transparency).ShortCutKeys(i)) Then allHooked = False
+                    If Not String.IsNullOrEmpty(LoadedSettings.Groups(Scale.SelectedGroupIndex).ShortCutKeys(i)) Then
+                        If Not DialogHelper.SetHook(Scale.KeyCodes(i), LoadedSettings.Groups(Scale.SelectedGroupIndex).ShortCutKeys(i)) Then allHooked = False
                     End If
                 Next
                 If Not allHooked Then DialogHelper.ShowMessage(Config.GetMessage(203), MessageBoxIcon.Error)
@@ -153,7 +153,7 @@ Partial Public Class SettingsForm
                     Exit Sub
                 Else
                     EditedSettings.SelectedGroupName = DefaultGroupName
-                    Scale.Transparency = 0
+                    Scale.SelectedGroupIndex = 0
                 End If
             End If
             ' Groups deleted while editing lose their file beside the environment file. Example:
@@ -172,27 +172,27 @@ Partial Public Class SettingsForm
             Config.CopySettingsGroups(EditedSettings, LoadedSettings, True)
             ApplySettings(LoadedSettings, True)
             _magnetWindow.ApplyDpiScale(Scale.ScaleFactor)
-            Scale.IsStartupEnabled = False
+            Scale.IsSettingsShown = False
             Me.Visible = False
         Catch ex As Exception
             DialogHelper.ShowMessage(ex.Message, MessageBoxIcon.Error)
         End Try
         ' This runs even after an error, restoring the wait icon while hooks are active.
-        If Scale.IsMultiProcess Then _magnetWindow.ButtonRun.BackgroundImage = ResourceAccessor.Wait.ToBitmap
+        If Scale.IsWaiting Then _magnetWindow.ButtonRun.BackgroundImage = ResourceAccessor.Wait.ToBitmap
     End Sub
     Private Sub SaveAndHide(sender As Object, e As EventArgs) Handles ButtonCancel.Click
         ' Cancel reverses the copy direction, putting the loaded values back over the edits.
         Config.CopySettingsGroups(LoadedSettings, EditedSettings, False)
         Config.CopySettingsGroups(LoadedSettings, EditedSettings, True)
         ApplySettings(LoadedSettings, False)
-        Scale.IsStartupEnabled = False
+        Scale.IsSettingsShown = False
         Me.Visible = False
-        If Scale.IsMultiProcess Then _magnetWindow.ButtonRun.BackgroundImage = ResourceAccessor.Wait.ToBitmap
+        If Scale.IsWaiting Then _magnetWindow.ButtonRun.BackgroundImage = ResourceAccessor.Wait.ToBitmap
     End Sub
     Private Sub RefreshVisibility(sender As Object, e As EventArgs) Handles Me.Activated, Me.Shown
-        ' The window stays shown only while IsStartupEnabled is set; OK and Cancel clear it.
+        ' The window stays shown only while IsSettingsShown is set; OK and Cancel clear it.
         ' Shown hides it at start too where no window manager activates it (Mono on bare X).
-        Me.Visible = Scale.IsStartupEnabled
+        Me.Visible = Scale.IsSettingsShown
         If Me.TopMost Then Me.TopMost = False
     End Sub
     Private Sub OnStartupCheckedChanged(sender As Object, e As EventArgs) Handles CheckBoxStartup.CheckedChanged

@@ -39,8 +39,8 @@ Partial Public Class SettingsForm
     Private Sub cF_GroupSet(data As SettingsManager.SettingsData, clearRows As Boolean)
         ComboBoxSettingsGroup.Items.Clear()
         ComboBoxSettingsGroup.Items.AddRange(data.GroupNames)
-        Scale.Transparency = GetSelectedGroupIndex(data)
-        ComboBoxSettingsGroup.SelectedIndex = Scale.Transparency
+        Scale.SelectedGroupIndex = GetSelectedGroupIndex(data)
+        ComboBoxSettingsGroup.SelectedIndex = Scale.SelectedGroupIndex
         If clearRows Then DataGridViewSettingArea.Rows.Clear()
         cF_SettingListShow(data)
     End Sub
@@ -87,7 +87,7 @@ Partial Public Class SettingsForm
             AppendItem(EditedSettings.Groups(index).PositionsY, 99999)
             AppendItem(EditedSettings.Groups(index).ProcessNames, "")
             Dim row As Integer = dgv.Rows.Add("", " - ", " - ", "なし", DefaultGroupName, "削除")
-            Scale.ShowHints = True
+            Scale.IsEdited = True
             If editName Then
                 dgv.CurrentCell = dgv.Rows(row).Cells(0)
                 dgv.BeginEdit(True)
@@ -139,7 +139,7 @@ Partial Public Class SettingsForm
     ''' <summary>The floating button at its saved place (the spot a release is compared with) and the settings window at its saved size.</summary>
     Private Sub cF_FormBoundsSet(pos As Point, size As Size)
         _magnetWindow.Location = New Point(LoadedSettings.IconX, LoadedSettings.IconY)
-        Scale.DefaultPosition = _magnetWindow.Location
+        Scale.ButtonPosition = _magnetWindow.Location
         Me.Size = New Size(LoadedSettings.FormWidth, LoadedSettings.FormHeight)
     End Sub
 
@@ -173,7 +173,7 @@ Partial Public Class SettingsForm
         ButtonAddSettingsGroup.Visible = True
         ButtonDelSettingsGroup.Visible = True
         ' The list label moves below the two options shown.
-        Scale.ProcessCount = CheckBoxStatusRelease.Height + CheckBoxMultiProc.Height + 6
+        Scale.RegisteredOptionsHeight = CheckBoxStatusRelease.Height + CheckBoxMultiProc.Height + 6
         LayoutControls(Nothing, Nothing)
     End Sub
 
@@ -224,7 +224,7 @@ Partial Public Class SettingsForm
             End If
         End If
         cF_GroupSet(data, True)
-        If Scale.IsMultiProcess Then RegisterActiveGroupHotkeys()
+        If Scale.IsWaiting Then RegisterActiveGroupHotkeys()
     End Sub
 
     ''' <summary>
@@ -232,7 +232,7 @@ Partial Public Class SettingsForm
     ''' the shortcuts that fail are listed after message 203.
     ''' </summary>
     Private Sub RegisterActiveGroupHotkeys()
-        Dim group As SettingsManager.GroupSettings = LoadedSettings.Groups(Scale.Transparency)
+        Dim group As SettingsManager.GroupSettings = LoadedSettings.Groups(Scale.SelectedGroupIndex)
         Dim failedKeys As String = ""
         ReDim Scale.KeyCodes(group.AreaNames.Length - 1)
         For i As Integer = 0 To Scale.KeyCodes.Length - 1
@@ -262,10 +262,10 @@ Partial Public Class SettingsForm
         End Try
         If processName Is Nothing Then Exit Sub
         TimerClickProcess.Stop()
-        EditedSettings.Groups(GetSelectedGroupIndex(EditedSettings)).ProcessNames(Scale.ActiveGroupIndex) = processName
-        DataGridViewSettingArea.Rows(Scale.ActiveGroupIndex).Cells(4).Value = If(processName = "", DefaultGroupName, processName)
-        Scale.ShowHints = True
-        Scale.IsDebugMode = True
+        EditedSettings.Groups(GetSelectedGroupIndex(EditedSettings)).ProcessNames(Scale.ProcessPickRow) = processName
+        DataGridViewSettingArea.Rows(Scale.ProcessPickRow).Cells(4).Value = If(processName = "", DefaultGroupName, processName)
+        Scale.IsEdited = True
+        Scale.IsProcessPicked = True
         DataGridViewSettingArea.Enabled = True
         Me.Enabled = True
     End Sub
@@ -304,7 +304,7 @@ Partial Public Class SettingsForm
     ''' </summary>
     Protected Overrides Sub WndProc(ByRef m As Message)
         If m.Msg = WM_HOTKEY Then
-            Scale.SelectedIndex = m.WParam.ToInt32()
+            Scale.HotkeyRow = m.WParam.ToInt32()
             Dim windowHandles As New List(Of IntPtr)
             WinApi.EnumWindows(Function(hwnd, lParam)
                                    windowHandles.Add(hwnd)

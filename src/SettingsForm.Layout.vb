@@ -133,10 +133,10 @@ Partial Public Class SettingsForm
             CheckBoxMultiProc.Location = New Point(CheckBoxIndent, p)
 
             p = CheckBoxStatusRelease.Location.Y
-            LabelPositionSettingList.Location = New Point(18, p + Scale.ProcessCount + 6)
+            LabelPositionSettingList.Location = New Point(18, p + Scale.RegisteredOptionsHeight + 6)
 
             ' グループが存在する場合
-            If Scale.ProcessCount > 0 Then
+            If Scale.RegisteredOptionsHeight > 0 Then
                 p = LabelPositionSettingList.Location.Y + LabelPositionSettingList.Size.Height + 6
 
                 ComboBoxSettingsGroup.Location = New Point(18, p)

@@ -179,16 +179,16 @@ Partial Public Class SettingsForm
 			' The auto-wait setting decides the Scale multi-process flag and which icon the
 			' floating button shows.
 			If Me.LoadedSettings.IsAutoWait Then
-				Me.Scale.IsMultiProcess = True
+				Me.Scale.IsWaiting = True
 				Me._magnetWindow.ButtonRun.BackgroundImage = ResourceAccessor.Wait.ToBitmap
 			ElseIf Not Me.LoadedSettings.IsAutoWait Then
-				Me.Scale.IsMultiProcess = False
+				Me.Scale.IsWaiting = False
 				Me._magnetWindow.ButtonRun.BackgroundImage = ResourceAccessor.Normal.ToBitmap
 			End If
 
 			Call Me.Config.RaiseExit()
 			Me.cF_GroupSet(Me.LoadedSettings, False)
-			If Me.Scale.IsMultiProcess Then Me.RegisterActiveGroupHotkeys()
+			If Me.Scale.IsWaiting Then Me.RegisterActiveGroupHotkeys()
 			Call Me.Config.RaiseSizeChanged()
 
 			'タブインデックスを手動設定
@@ -230,8 +230,8 @@ Partial Public Class SettingsForm
 			If Control.MouseButtons = MouseButtons.Left Then
 				Me.Scale.PressedButton = Control.MouseButtons
 				' Records where the floating button stood when the left-button press began.
-				Me.Scale.DefaultPosition.X = Me._magnetWindow.Location.X
-				Me.Scale.DefaultPosition.Y = Me._magnetWindow.Location.Y
+				Me.Scale.ButtonPosition.X = Me._magnetWindow.Location.X
+				Me.Scale.ButtonPosition.Y = Me._magnetWindow.Location.Y
 			ElseIf Control.MouseButtons = MouseButtons.Right Then
 				For i As Integer = 0 To Me.Scale.KeyCodes.Length - 1
 					Me.DialogHelper.ReleaseHook(Me.Scale.KeyCodes(i))
@@ -250,7 +250,7 @@ Partial Public Class SettingsForm
 				' rows are not appended twice.
 				Me.DataGridViewSettingArea.Rows.Clear()
 				Me.cF_SettingListShow(Me.LoadedSettings)
-				Me.Scale.IsStartupEnabled = True
+				Me.Scale.IsSettingsShown = True
 				Me.TopMost = True
 				MyBase.Show()
 			End If

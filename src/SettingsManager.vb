@@ -52,25 +52,25 @@ Public Class SettingsManager
     End Structure
     Friend Structure EnvironmentInfo
         Public AppName As String                          'ソフトウェア名称 ※擬態化でファイル名が異なるケースのため格納
-        Public IsStartupEnabled As Boolean                '起動フラグ
-        Public IsMultiProcess As Boolean                  'API呼出し時 参照渡しする必要のある実体
+        Public IsSettingsShown As Boolean                 '設定画面の表示中フラグ
+        Public IsWaiting As Boolean                       '待機中（割当キー登録中）フラグ
         Public KeyCodes As Int16()                        'API呼出し時 参照渡しする必要のある実体
-        Public SelectedIndex As Integer                   'タスクトレイ登録
+        Public HotkeyRow As Integer                       '押された割当キーの設定行
         Public IsWaitEnabled As Boolean                   'ステータス解除の確認ダイアログが開いているかを記憶する
-        Public ProcessCount As Integer                    'ステータス解除の確認ダイアログが開いた時刻を記憶する
-        Public IsDebugMode As Boolean                     'カウントダウン案内ウィンドウの表示制御
-        Public ActiveGroupIndex As Integer                'カウントダウン案内ウィンドウの名前
+        Public RegisteredOptionsHeight As Integer         '登録時に表示するオプションの高さ
+        Public IsProcessPicked As Boolean                 'プロセス名取得完了フラグ
+        Public ProcessPickRow As Integer                  'プロセス名を取得する設定行
         Public LastError As String                        'カウントダウン案内ウィンドウの直前のタイトル
         Public ScratchBuffer As Byte()                    'サウンドの置き場
-        Public SystemWindowClasses As List(Of String)     '除外クラス名
-        Public TrayMenuNames As List(Of String)           '除外タイトル名
-        Public ScaleFactor As Single                      'バージョン（全体の増分記録用）
+        Public ExcludedClassNames As List(Of String)      '除外クラス名
+        Public ExcludedProcessNames As List(Of String)    '除外プロセス名
+        Public ScaleFactor As Single                      '表示倍率
         Public WindowSize As Size                         'フォームサイズ（DPI対応で必要）
-        Public Transparency As Integer                    'アドレス検索
-        Public ShowHints As Boolean                       'ShiftキーのReverse対応用（1つでも登録されている場合 Reverse）
+        Public SelectedGroupIndex As Integer              '選択グループのインデックス
+        Public IsEdited As Boolean                        'データ変更フラグ
         Public RowHeight As Integer                       '処理対象アプリとするフラグ
         Public Padding As Integer                         '処理対象アプリとするグレーゾーンフラグ
-        Public DefaultPosition As Point                   '設定フォーム位置（初期表示）
+        Public ButtonPosition As Point                    'フローティングボタンの位置
         Public ActivePosition As Point                    '設定フォーム位置（我前回位置）
         Public PressedButton As MouseButtons              'マウスドラッグ時の退避ボタン
         Public EnvironmentFilePath As String              '設定の保存場所
@@ -150,26 +150,26 @@ Public Class SettingsManager
             '----------------------------------------------------------------------
             'タスクトレイ情報初期化 & その他
             '----------------------------------------------------------------------
-            '起動フラグ初期化
-            env.IsStartupEnabled = False
-            '呼出し時 参照渡しする必要のある初期化
-            env.IsMultiProcess = False
+            '設定画面は非表示
+            env.IsSettingsShown = False
+            '待機していない
+            env.IsWaiting = False
             ' A one-element array, so only index 0 exists.
             ReDim env.KeyCodes(0)
-            'タスクトレイ登録初期化
-            env.SelectedIndex = 0
+            '押された割当キーの設定行
+            env.HotkeyRow = 0
             'ステータス解除の確認ダイアログは閉じている
             env.IsWaitEnabled = False
-            'ステータス解除の確認ダイアログが開かれた時刻は初期値
-            env.ProcessCount = 0
-            'カウントダウンウィンドウのタイトル
-            env.IsDebugMode = False
-            'カウントダウンウィンドウのタイトル
-            env.ActiveGroupIndex = -1
+            '登録時のオプションは非表示
+            env.RegisteredOptionsHeight = 0
+            'プロセス名取得完了フラグ
+            env.IsProcessPicked = False
+            'プロセス名を取得する設定行なし
+            env.ProcessPickRow = -1
             'サウンド
             ReDim env.ScratchBuffer(rng.Next(0, 5))
             '他のクラスネームでも比較処理させたい場合ここに追加する
-            env.SystemWindowClasses =
+            env.ExcludedClassNames =
             New System.Collections.Generic.List(Of String) From {
             "Shell_TrayWnd",
             "Shell_SecondaryTrayWnd",
@@ -184,7 +184,7 @@ Public Class SettingsManager
             "DummyDWMListenerWindow"
             }
             'AntiLockした想定では計測位置がウィンドウサイズ側の画面外にあるため除外必須のフォームがここに入る
-            env.TrayMenuNames =
+            env.ExcludedProcessNames =
             New System.Collections.Generic.List(Of String) From {
             "MagTrayMenu",
             "MagRoleArrow",
@@ -197,12 +197,10 @@ Public Class SettingsManager
             'バージョン初期値セット
             env.ScaleFactor = 1.0
 
-            env.Transparency = 0
+            env.SelectedGroupIndex = 0
 
-            'シフトキーのReverse ※全アプリケーション一括しかない１つでもあればReverse
-            'Shiftが押されれば必ずReverse（あくまで機能拡張部のため）
-            '分割案内機能・ボックス案内機能
-            env.ShowHints = False
+            'データ変更フラグ
+            env.IsEdited = False
 
             '処理対象アプリとするフラグ
             env.RowHeight = 14
@@ -215,7 +213,7 @@ Public Class SettingsManager
             Integer.TryParse((System.Windows.Forms.Screen.GetWorkingArea(New Point(0, 0)).Height / 2).ToString(), centerY)
             ' Both positions start at the centre of the working area of the screen containing
             ' (0, 0): a 1920 by 1040 area gives (960, 520).
-            env.DefaultPosition = New Point(centerX, centerY)
+            env.ButtonPosition = New Point(centerX, centerY)
             env.ActivePosition = New Point(centerX, centerY)
 
             '設定保存先

@@ -20,7 +20,7 @@ Public Class SettingsFileTests
 
                  form = Restart(form)
                  Assert.True(form.LoadedSettings.IsAutoWait)
-                 Assert.True(form.Scale.IsMultiProcess)
+                 Assert.True(form.Scale.IsWaiting)
                  Assert.Equal({"saved|120,   45| - |なし|デフォルト|削除"}, Cells(form))
                  Assert.Equal(New Point(300, 200), FloatingButton().Location)
                  Assert.Equal(New Size(900, 600), form.Size)
@@ -68,7 +68,7 @@ Public Class SettingsFileTests
                  Assert.Equal({"デフォルト", "Work"}, form.LoadedSettings.GroupNames)
                  Assert.Equal({"d"}, form.LoadedSettings.Groups(0).AreaNames)
                  Assert.Equal({"xmessage"}, form.LoadedSettings.Groups(1).ProcessNames)
-                 Assert.Equal(1, form.Scale.Transparency)
+                 Assert.Equal(1, form.Scale.SelectedGroupIndex)
 
                  IO.File.Delete(groupFile)
                  OpenSettings(form)

@@ -10,7 +10,7 @@ Public Class StartTests
                  Assert.True(IO.Directory.Exists(home))
                  Assert.True(FloatingButton().Visible)
                  Assert.False(form.Visible)
-                 Assert.False(form.Scale.IsMultiProcess)
+                 Assert.False(form.Scale.IsWaiting)
              End Sub)
     End Sub
 
@@ -24,7 +24,7 @@ Public Class StartTests
                  form.Dispose()
                  FloatingButton().Dispose()
                  form = StartProgram(home)
-                 Assert.True(form.Scale.IsMultiProcess)
+                 Assert.True(form.Scale.IsWaiting)
                  ClickOn(FloatingButton().ButtonRun, 3)
                  Assert.True(WaitUntil(Function() form.Visible))
                  Assert.True(form.CheckBoxAutoWait.Checked)
