@@ -38,44 +38,44 @@ Partial Public Class SettingsForm
             Dim data As SettingsManager.NativeWindowData = ThreadContext.Value
             data.IsEnabled = False
             data.WindowHandle = IntPtr.Zero
-            data.IsVisible = False
+            data.UsesSavedPosition = False
             data.LeftPosition = 0
             data.TopPosition = 0
-            data.IsTopMost = False
-            data.Index = 0
-            data.Count = 0
-            data.Flags = 0
-            data.Level = 0
-            data.Code = 0
-            data.Title = ""
-            data.TitleBuffer = New StringBuilder(256)
-            data.StyleFlags = 0UI
-            data.ExStyleFlags = 0UI
-            data.ColorKey = 0UI
-            data.Alpha = 0UI
-            data.CursorPosition = Nothing
-            data.ParentHandle = IntPtr.Zero
-            data.Info = Nothing
+            data.UsesSavedSize = False
+            data.Width = 0
+            data.Height = 0
+            data.ScaledWidth = 0
+            data.ScaledHeight = 0
+            data.ProcessId = 0
+            data.ProcessName = ""
+            data.ClassName = New StringBuilder(256)
+            data.WindowDpiX = 0UI
+            data.WindowDpiY = 0UI
+            data.TargetDpiX = 0UI
+            data.TargetDpiY = 0UI
+            data.TargetPoint = Nothing
+            data.MonitorHandle = IntPtr.Zero
+            data.Bounds = Nothing
             ' An empty handle slot leaves the record disabled with all fields reset.
-            If IsNothing(Owner.DialogHelper.Api.ExtraIconHandles(index)) Then
+            If IsNothing(Owner.DialogHelper.Api.WindowHandles(index)) Then
                 ThreadContext.Value = data
                 Return
             End If
-            data.WindowHandle = Owner.DialogHelper.Api.ExtraIconHandles(index)
-            WinApi.GetWindowThreadProcessId(data.WindowHandle, data.Code)
-            Dim proc As Process = Process.GetProcessById(data.Code)
-            data.Title = proc.ProcessName
+            data.WindowHandle = Owner.DialogHelper.Api.WindowHandles(index)
+            WinApi.GetWindowThreadProcessId(data.WindowHandle, data.ProcessId)
+            Dim proc As Process = Process.GetProcessById(data.ProcessId)
+            data.ProcessName = proc.ProcessName
             ' A non-empty process name for the slot selects matching by name. An empty one falls
             ' through to matching only the foreground window.
             If Not String.IsNullOrEmpty(Owner.LoadedSettings.Groups(Owner.Scale.SelectedGroupIndex).ProcessNames(Owner.Scale.HotkeyRow)) Then
                 ProcessListed = True
-                If Owner.LoadedSettings.Groups(Owner.Scale.SelectedGroupIndex).ProcessNames(Owner.Scale.HotkeyRow) = data.Title Then
-                    data.TitleBuffer.Clear()
-                    WinApi.GetClassName(data.WindowHandle, data.TitleBuffer, data.TitleBuffer.Capacity)
+                If Owner.LoadedSettings.Groups(Owner.Scale.SelectedGroupIndex).ProcessNames(Owner.Scale.HotkeyRow) = data.ProcessName Then
+                    data.ClassName.Clear()
+                    WinApi.GetClassName(data.WindowHandle, data.ClassName, data.ClassName.Capacity)
                     ' Class names are compared exactly, so only windows whose class is listed are
                     ' skipped.
                     For Each className As String In Owner.Scale.ExcludedClassNames
-                        If data.TitleBuffer.ToString() = className Then
+                        If data.ClassName.ToString() = className Then
                             data.IsEnabled = False
                             ThreadContext.Value = data
                             Return
@@ -86,13 +86,13 @@ Partial Public Class SettingsForm
                     If Owner.LoadedSettings.IsStatusReleased AndAlso WinApi.IsIconic(data.WindowHandle) Then
                         WinApi.ShowWindow(data.WindowHandle, 9)
                     End If
-                    If Not WinApi.GetWindowRect(data.WindowHandle, data.Info) Then
+                    If Not WinApi.GetWindowRect(data.WindowHandle, data.Bounds) Then
                         ThreadContext.Value = data
                         Return
                     End If
                     ' A rectangle with zero width or height is rejected, leaving the record
                     ' disabled.
-                    If data.Info.Left = data.Info.Right OrElse data.Info.Top = data.Info.Bottom Then
+                    If data.Bounds.Left = data.Bounds.Right OrElse data.Bounds.Top = data.Bounds.Bottom Then
                         ThreadContext.Value = data
                         Return
                     End If
@@ -103,7 +103,7 @@ Partial Public Class SettingsForm
                     Return
                 End If
             ElseIf Not IsNothing(ForegroundHandle) AndAlso ForegroundHandle = data.WindowHandle Then
-                WinApi.GetClassName(data.WindowHandle, data.TitleBuffer, data.TitleBuffer.Capacity)
+                WinApi.GetClassName(data.WindowHandle, data.ClassName, data.ClassName.Capacity)
                 For Each processName As String In Owner.Scale.ExcludedProcessNames
                     If proc.ProcessName = processName Then
                         data.IsEnabled = False
@@ -111,12 +111,12 @@ Partial Public Class SettingsForm
                         Return
                     End If
                 Next
-                If Not WinApi.GetWindowRect(data.WindowHandle, data.Info) Then
+                If Not WinApi.GetWindowRect(data.WindowHandle, data.Bounds) Then
                     data.IsEnabled = False
                     ThreadContext.Value = data
                     Return
                 End If
-                If data.Info.Left = data.Info.Right OrElse data.Info.Top = data.Info.Bottom Then
+                If data.Bounds.Left = data.Bounds.Right OrElse data.Bounds.Top = data.Bounds.Bottom Then
                     data.IsEnabled = False
                     ThreadContext.Value = data
                     Return
@@ -128,86 +128,86 @@ Partial Public Class SettingsForm
                 Return
             End If
             If data.IsEnabled Then
-                ' Width and height both 0 keep the window's current size. IsTopMost records
+                ' Width and height both 0 keep the window's current size. UsesSavedSize records
                 ' whether the saved size is used instead.
                 If Owner.LoadedSettings.Groups(Owner.Scale.SelectedGroupIndex).SizesX(Owner.Scale.HotkeyRow) = 0 And Owner.LoadedSettings.Groups(Owner.Scale.SelectedGroupIndex).SizesY(Owner.Scale.HotkeyRow) = 0 Then
-                    data.IsTopMost = False
-                    data.Info = Nothing
-                    If WinApi.GetWindowRect(data.WindowHandle, data.Info) Then
-                        data.Index = Math.Abs(data.Info.Right - data.Info.Left)
-                        data.Count = Math.Abs(data.Info.Bottom - data.Info.Top)
+                    data.UsesSavedSize = False
+                    data.Bounds = Nothing
+                    If WinApi.GetWindowRect(data.WindowHandle, data.Bounds) Then
+                        data.Width = Math.Abs(data.Bounds.Right - data.Bounds.Left)
+                        data.Height = Math.Abs(data.Bounds.Bottom - data.Bounds.Top)
                     Else
                         ThreadContext.Value = data
                         Return
                     End If
                 Else
-                    data.IsTopMost = True
-                    data.Index = Owner.LoadedSettings.Groups(Owner.Scale.SelectedGroupIndex).SizesX(Owner.Scale.HotkeyRow)
-                    data.Count = Owner.LoadedSettings.Groups(Owner.Scale.SelectedGroupIndex).SizesY(Owner.Scale.HotkeyRow)
+                    data.UsesSavedSize = True
+                    data.Width = Owner.LoadedSettings.Groups(Owner.Scale.SelectedGroupIndex).SizesX(Owner.Scale.HotkeyRow)
+                    data.Height = Owner.LoadedSettings.Groups(Owner.Scale.SelectedGroupIndex).SizesY(Owner.Scale.HotkeyRow)
                     ' A maximized window is restored so the saved size can take effect.
                     If WinApi.IsZoomed(data.WindowHandle) Then
                         WinApi.ShowWindow(data.WindowHandle, 9)
                     End If
                 End If
-                ' Left and top both 99999 keep the window's current position. IsVisible records
+                ' Left and top both 99999 keep the window's current position. UsesSavedPosition records
                 ' whether the saved position is used.
                 If Owner.LoadedSettings.Groups(Owner.Scale.SelectedGroupIndex).PositionsX(Owner.Scale.HotkeyRow) = 99999 And Owner.LoadedSettings.Groups(Owner.Scale.SelectedGroupIndex).PositionsY(Owner.Scale.HotkeyRow) = 99999 Then
-                    data.IsVisible = False
-                    data.Info = Nothing
-                    If WinApi.GetWindowRect(data.WindowHandle, data.Info) Then
-                        data.LeftPosition = data.Info.Left
-                        data.TopPosition = data.Info.Top
+                    data.UsesSavedPosition = False
+                    data.Bounds = Nothing
+                    If WinApi.GetWindowRect(data.WindowHandle, data.Bounds) Then
+                        data.LeftPosition = data.Bounds.Left
+                        data.TopPosition = data.Bounds.Top
                     Else
                         ThreadContext.Value = data
                         Return
                     End If
                 Else
-                    data.IsVisible = True
+                    data.UsesSavedPosition = True
                     data.LeftPosition = Owner.LoadedSettings.Groups(Owner.Scale.SelectedGroupIndex).PositionsX(Owner.Scale.HotkeyRow)
                     data.TopPosition = Owner.LoadedSettings.Groups(Owner.Scale.SelectedGroupIndex).PositionsY(Owner.Scale.HotkeyRow)
                     If WinApi.IsZoomed(data.WindowHandle) Then
                         WinApi.ShowWindow(data.WindowHandle, 9)
                     End If
                 End If
-                ' StyleFlags and ExStyleFlags receive the DPI of the monitor nearest the window.
-                ' ColorKey and Alpha receive the DPI of the monitor nearest the target point.
-                data.ParentHandle = WinApi.MonitorFromWindow(data.WindowHandle, 2)
-                If Not IsNothing(data.ParentHandle) Then
-                    WinApi.GetDpiForMonitor(data.ParentHandle, 0, data.StyleFlags, data.ExStyleFlags)
-                    data.ParentHandle = IntPtr.Zero
-                    data.CursorPosition.X = data.LeftPosition
-                    data.CursorPosition.Y = data.TopPosition
-                    data.ParentHandle = WinApi.MonitorFromPoint(data.CursorPosition, 2)
-                    If Not IsNothing(data.ParentHandle) Then
-                        WinApi.GetDpiForMonitor(data.ParentHandle, 0, data.ColorKey, data.Alpha)
+                ' WindowDpiX and WindowDpiY receive the DPI of the monitor nearest the window.
+                ' TargetDpiX and TargetDpiY receive the DPI of the monitor nearest the target point.
+                data.MonitorHandle = WinApi.MonitorFromWindow(data.WindowHandle, 2)
+                If Not IsNothing(data.MonitorHandle) Then
+                    WinApi.GetDpiForMonitor(data.MonitorHandle, 0, data.WindowDpiX, data.WindowDpiY)
+                    data.MonitorHandle = IntPtr.Zero
+                    data.TargetPoint.X = data.LeftPosition
+                    data.TargetPoint.Y = data.TopPosition
+                    data.MonitorHandle = WinApi.MonitorFromPoint(data.TargetPoint, 2)
+                    If Not IsNothing(data.MonitorHandle) Then
+                        WinApi.GetDpiForMonitor(data.MonitorHandle, 0, data.TargetDpiX, data.TargetDpiY)
                     End If
                 End If
-                data.Flags = data.Index
-                data.Level = data.Count
+                data.ScaledWidth = data.Width
+                data.ScaledHeight = data.Height
                 ' Width prefers the X DPI pair and falls back to the Y pair. No scaling is done
                 ' when both DPIs are 96 or when they are equal. For example, 800 * (144 / 96) =
                 ' 1200.
-                If data.StyleFlags > 0 AndAlso data.ColorKey > 0 Then
-                    If (data.StyleFlags <> 96 OrElse data.ColorKey <> 96) AndAlso data.StyleFlags <> data.ColorKey Then
-                        data.Flags = CInt(data.Index * (data.StyleFlags / data.ColorKey))
+                If data.WindowDpiX > 0 AndAlso data.TargetDpiX > 0 Then
+                    If (data.WindowDpiX <> 96 OrElse data.TargetDpiX <> 96) AndAlso data.WindowDpiX <> data.TargetDpiX Then
+                        data.ScaledWidth = CInt(data.Width * (data.WindowDpiX / data.TargetDpiX))
                     End If
-                ElseIf data.ExStyleFlags > 0 AndAlso data.Alpha > 0 Then
-                    If data.ExStyleFlags <> 96 OrElse data.Alpha <> 96 Then
-                        If data.ExStyleFlags <> data.Alpha Then
-                            data.Flags = CInt(data.Index * (data.ExStyleFlags / data.Alpha))
+                ElseIf data.WindowDpiY > 0 AndAlso data.TargetDpiY > 0 Then
+                    If data.WindowDpiY <> 96 OrElse data.TargetDpiY <> 96 Then
+                        If data.WindowDpiY <> data.TargetDpiY Then
+                            data.ScaledWidth = CInt(data.Width * (data.WindowDpiY / data.TargetDpiY))
                         End If
                     End If
                 End If
                 ' Height prefers the Y DPI pair and falls back to the X pair, with the same skip
                 ' rules as width.
-                If data.ExStyleFlags > 0 AndAlso data.Alpha > 0 Then
-                    If (data.ExStyleFlags <> 96 OrElse data.Alpha <> 96) AndAlso data.ExStyleFlags <> data.Alpha Then
-                        data.Level = CInt(data.Count * (data.ExStyleFlags / data.Alpha))
+                If data.WindowDpiY > 0 AndAlso data.TargetDpiY > 0 Then
+                    If (data.WindowDpiY <> 96 OrElse data.TargetDpiY <> 96) AndAlso data.WindowDpiY <> data.TargetDpiY Then
+                        data.ScaledHeight = CInt(data.Height * (data.WindowDpiY / data.TargetDpiY))
                     End If
-                ElseIf data.StyleFlags > 0 AndAlso data.ColorKey > 0 Then
-                    If data.StyleFlags <> 96 OrElse data.ColorKey <> 96 Then
-                        If data.StyleFlags <> data.ColorKey Then
-                            data.Level = CInt(data.Count * (data.StyleFlags / data.ColorKey))
+                ElseIf data.WindowDpiX > 0 AndAlso data.TargetDpiX > 0 Then
+                    If data.WindowDpiX <> 96 OrElse data.TargetDpiX <> 96 Then
+                        If data.WindowDpiX <> data.TargetDpiX Then
+                            data.ScaledHeight = CInt(data.Height * (data.WindowDpiX / data.TargetDpiX))
                         End If
                     End If
                 End If

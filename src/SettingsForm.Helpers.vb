@@ -310,7 +310,7 @@ Partial Public Class SettingsForm
                                    windowHandles.Add(hwnd)
                                    Return True
                                End Function, 0)
-            DialogHelper.Api.ExtraIconHandles = windowHandles.ToArray()
+            DialogHelper.Api.WindowHandles = windowHandles.ToArray()
             Dim context As New ArrangeContext With {.Owner = Me, .ForegroundHandle = WinApi.GetForegroundWindow(),
                                                     .ThreadContext = New Threading.ThreadLocal(Of SettingsManager.NativeWindowData)}
             Threading.Tasks.Parallel.For(0, windowHandles.Count,
@@ -318,7 +318,7 @@ Partial Public Class SettingsForm
                     Try
                         context.ArrangeWindow(index, loopState)
                         Dim data As SettingsManager.NativeWindowData = context.ThreadContext.Value
-                        If data.IsEnabled Then WinApi.MoveWindow(data.WindowHandle, data.LeftPosition, data.TopPosition, data.Flags, data.Level, True)
+                        If data.IsEnabled Then WinApi.MoveWindow(data.WindowHandle, data.LeftPosition, data.TopPosition, data.ScaledWidth, data.ScaledHeight, True)
                     Catch ex As Exception
                         ' A window that vanished or whose process cannot be read is skipped.
                     End Try

@@ -29,26 +29,26 @@ Public Class SettingsManager
     '構造体宣言
     '-------------------------------------------------------------------------------
     Friend Structure NativeWindowData
-        Public WindowHandle As IntPtr                         '共通で使用するので必要
-        Public IsVisible As Boolean                           '共通で使用するので必要
-        Public LeftPosition As Integer                        '共通で使用するので必要
-        Public TopPosition As Integer                         '共通で使用するので必要
-        Public IsTopMost As Boolean                           '共通で使用するので必要
-        Public Index As Integer                               '共通で使用するので必要
-        Public Count As Integer                               '共通で使用するので必要
-        Public Flags As Integer                               '共通で使用するので必要
-        Public Level As Integer                               '共通で使用するので必要
-        Public IsEnabled As Boolean                           '共通で使用するので必要
-        Public Code As Integer                                '共通で使用するので必要
-        Public Title As String                                '共通で使用するので必要
-        Public TitleBuffer As System.Text.StringBuilder       '共通で使用するので必要
-        Public StyleFlags As UInteger                         '共通で使用するので必要
-        Public ExStyleFlags As UInteger                       '共通で使用するので必要
-        Public ColorKey As UInteger                           '共通で使用するので必要
-        Public Alpha As UInteger                              '共通で使用するので必要
-        Public CursorPosition As Point                        '共通で使用するので必要
-        Public ParentHandle As System.IntPtr                  '共通で使用するので必要
-        Public Info As WinApi.BoundsRect
+        Public WindowHandle As IntPtr                         '対象ウィンドウ
+        Public UsesSavedPosition As Boolean                   '設定位置に移動する
+        Public LeftPosition As Integer                        '移動先の左端
+        Public TopPosition As Integer                         '移動先の上端
+        Public UsesSavedSize As Boolean                       '設定サイズに変更する
+        Public Width As Integer                               '変更後の幅
+        Public Height As Integer                              '変更後の高さ
+        Public ScaledWidth As Integer                         'DPI補正後の幅
+        Public ScaledHeight As Integer                        'DPI補正後の高さ
+        Public IsEnabled As Boolean                           '移動対象
+        Public ProcessId As Integer                           'プロセスID
+        Public ProcessName As String                          'プロセス名
+        Public ClassName As System.Text.StringBuilder         'クラス名
+        Public WindowDpiX As UInteger                         'ウィンドウのモニターの水平DPI
+        Public WindowDpiY As UInteger                         'ウィンドウのモニターの垂直DPI
+        Public TargetDpiX As UInteger                         '移動先のモニターの水平DPI
+        Public TargetDpiY As UInteger                         '移動先のモニターの垂直DPI
+        Public TargetPoint As Point                           '移動先の左上
+        Public MonitorHandle As System.IntPtr                 'モニター
+        Public Bounds As WinApi.BoundsRect
     End Structure
     Friend Structure EnvironmentInfo
         Public AppName As String                          'ソフトウェア名称 ※擬態化でファイル名が異なるケースのため格納

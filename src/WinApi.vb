@@ -85,7 +85,7 @@ Public Class WinApi
 
 #End Region
 
-    Friend ExtraIconHandles As IntPtr()
+    Friend WindowHandles As IntPtr()
 
 #Region "インデックス"
 
