@@ -10,7 +10,7 @@ Partial Public Class SettingsForm
         Dim dgv As DataGridView = Me.DataGridViewSettingArea
 
         '対象グループのインデックスを取得
-        Dim nameColumnIndex As Integer = GetSelectedGroupIndex(EditedSettings)
+        Dim groupIndex As Integer = GetSelectedGroupIndex(EditedSettings)
 
         ' Header cells raise this event with index -1, and these checks skip them.
         If e.RowIndex >= 0 Then
@@ -67,15 +67,15 @@ Partial Public Class SettingsForm
                             ' below is still redrawn from them.
                             If myReturn = Windows.Forms.DialogResult.OK Then
                                 '値を格納
-                                EditedSettings.Groups(nameColumnIndex).PositionsX(e.RowIndex) = LocationDialog.LocationX
-                                EditedSettings.Groups(nameColumnIndex).PositionsY(e.RowIndex) = LocationDialog.LocationY
+                                EditedSettings.Groups(groupIndex).PositionsX(e.RowIndex) = LocationDialog.LocationX
+                                EditedSettings.Groups(groupIndex).PositionsY(e.RowIndex) = LocationDialog.LocationY
                                 ' データ変更フラグON メモリーとGridView（直接変更したデータ）を同期化
                                 Scale.IsEdited = True
 
                             ElseIf myReturn = Windows.Forms.DialogResult.No Then
                                 '値を初期化
-                                EditedSettings.Groups(nameColumnIndex).PositionsX(e.RowIndex) = 99999
-                                EditedSettings.Groups(nameColumnIndex).PositionsY(e.RowIndex) = 99999
+                                EditedSettings.Groups(groupIndex).PositionsX(e.RowIndex) = 99999
+                                EditedSettings.Groups(groupIndex).PositionsY(e.RowIndex) = 99999
                                 ' データ変更フラグON メモリーとGridView（直接変更したデータ）を同期化
                                 Scale.IsEdited = True
                             End If
@@ -83,13 +83,13 @@ Partial Public Class SettingsForm
                             ' 99999 in both X and Y means no position and shows " - ". If only one
                             ' of them is 99999, the numbers are shown. Y is left-padded to four
                             ' characters, so X=120, Y=45 gives "120,   45".
-                            If EditedSettings.Groups(nameColumnIndex).PositionsX(e.RowIndex) = 99999 _
-                            And EditedSettings.Groups(nameColumnIndex).PositionsY(e.RowIndex) = 99999 Then
+                            If EditedSettings.Groups(groupIndex).PositionsX(e.RowIndex) = 99999 _
+                            And EditedSettings.Groups(groupIndex).PositionsY(e.RowIndex) = 99999 Then
                                 dgv.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = " - "
                             Else
-                                dgv.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = CStr(EditedSettings.Groups(nameColumnIndex).PositionsX(e.RowIndex)) _
+                                dgv.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = CStr(EditedSettings.Groups(groupIndex).PositionsX(e.RowIndex)) _
                                                                                 & ", " _
-                                                                                & EditedSettings.Groups(nameColumnIndex).PositionsY(e.RowIndex).ToString.PadLeft(4, " "c)
+                                                                                & EditedSettings.Groups(groupIndex).PositionsY(e.RowIndex).ToString.PadLeft(4, " "c)
                             End If
                             LocationDialog.Visible = False
 
@@ -133,33 +133,33 @@ Partial Public Class SettingsForm
                             ' Same rule as for position, with 0 as the "none" value.
                             If myReturn = Windows.Forms.DialogResult.OK Then
                                 '値を格納
-                                EditedSettings.Groups(nameColumnIndex).SizesX(e.RowIndex) = LocationDialog.ResultWidth
-                                EditedSettings.Groups(nameColumnIndex).SizesY(e.RowIndex) = LocationDialog.ResultHeight
+                                EditedSettings.Groups(groupIndex).SizesX(e.RowIndex) = LocationDialog.ResultWidth
+                                EditedSettings.Groups(groupIndex).SizesY(e.RowIndex) = LocationDialog.ResultHeight
                                 ' データ変更フラグON メモリーとGridView（直接変更したデータ）を同期化
                                 Scale.IsEdited = True
 
                             ElseIf myReturn = Windows.Forms.DialogResult.No Then
                                 '値を初期化
-                                EditedSettings.Groups(nameColumnIndex).SizesX(e.RowIndex) = 0
-                                EditedSettings.Groups(nameColumnIndex).SizesY(e.RowIndex) = 0
+                                EditedSettings.Groups(groupIndex).SizesX(e.RowIndex) = 0
+                                EditedSettings.Groups(groupIndex).SizesY(e.RowIndex) = 0
                                 ' データ変更フラグON メモリーとGridView（直接変更したデータ）を同期化
                                 Scale.IsEdited = True
                             End If
                             ' A size of 0 by 0 means no size and shows " - ". Width 800 and height
                             ' 600 give "800,  600".
-                            If EditedSettings.Groups(nameColumnIndex).SizesX(e.RowIndex) = 0 And EditedSettings.Groups(nameColumnIndex).SizesY(e.RowIndex) = 0 Then
+                            If EditedSettings.Groups(groupIndex).SizesX(e.RowIndex) = 0 And EditedSettings.Groups(groupIndex).SizesY(e.RowIndex) = 0 Then
                                 dgv.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = " - "
                             Else
-                                dgv.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = CStr(EditedSettings.Groups(nameColumnIndex).SizesX(e.RowIndex)) _
+                                dgv.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = CStr(EditedSettings.Groups(groupIndex).SizesX(e.RowIndex)) _
                                                                                 & ", " _
-                                                                                & EditedSettings.Groups(nameColumnIndex).SizesY(e.RowIndex).ToString.PadLeft(4, " "c)
+                                                                                & EditedSettings.Groups(groupIndex).SizesY(e.RowIndex).ToString.PadLeft(4, " "c)
                             End If
                             LocationDialog.Visible = False
 
                         ElseIf dgv.Columns(e.ColumnIndex).Name = "colShortCutKey" Then
                             'ショートカットキー
                             '設定ショートカットキー入力ウィンドウ呼び出し
-                            HookWindow.ShortCutKey = EditedSettings.Groups(nameColumnIndex).ShortCutKeys(e.RowIndex)
+                            HookWindow.ShortCutKey = EditedSettings.Groups(groupIndex).ShortCutKeys(e.RowIndex)
                             ' Sizes follow Scale.ScaleFactor. At 1.5 the font is 18 pt and the
                             ' minimum size is 570 by 420.
                             HookWindow.TextBoxShortCutKey.Font = New Font("ＭＳ ゴシック", 12.0F * Scale.ScaleFactor)
@@ -168,23 +168,23 @@ Partial Public Class SettingsForm
 
                             If myReturn = Windows.Forms.DialogResult.OK Then
                                 'OK
-                                EditedSettings.Groups(nameColumnIndex).ShortCutKeys(e.RowIndex) = HookWindow.ShortCutKey
+                                EditedSettings.Groups(groupIndex).ShortCutKeys(e.RowIndex) = HookWindow.ShortCutKey
                                 ' データ変更フラグON メモリーとGridView（直接変更したデータ）を同期化
                                 Scale.IsEdited = True
 
                             ElseIf myReturn = Windows.Forms.DialogResult.No Then
-                                EditedSettings.Groups(nameColumnIndex).ShortCutKeys(e.RowIndex) = ""
+                                EditedSettings.Groups(groupIndex).ShortCutKeys(e.RowIndex) = ""
                                 ' データ変更フラグON メモリーとGridView（直接変更したデータ）を同期化
                                 Scale.IsEdited = True
                             End If
 
                             ' Runs for every dialog result, including cancel, so message 204 also
                             ' appears when the key was already empty.
-                            If EditedSettings.Groups(nameColumnIndex).ShortCutKeys(e.RowIndex) = "" Then
+                            If EditedSettings.Groups(groupIndex).ShortCutKeys(e.RowIndex) = "" Then
                                 dgv.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = "なし"
                                 ShowToolTipAutoHide(Config.GetMessage(204))
                             Else
-                                dgv.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = EditedSettings.Groups(nameColumnIndex).ShortCutKeys(e.RowIndex)
+                                dgv.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = EditedSettings.Groups(groupIndex).ShortCutKeys(e.RowIndex)
                             End If
 
                         ElseIf dgv.Columns(e.ColumnIndex).Name = "colProcessName" Then
@@ -200,7 +200,7 @@ Partial Public Class SettingsForm
                             ' before the timer starts, so the row holds an empty name until a new
                             ' one is stored.
                             Scale.ProcessPickRow = e.RowIndex
-                            EditedSettings.Groups(nameColumnIndex).ProcessNames(Scale.ProcessPickRow) = ""
+                            EditedSettings.Groups(groupIndex).ProcessNames(Scale.ProcessPickRow) = ""
                             DataGridViewSettingArea.Rows(Scale.ProcessPickRow).Cells(4).Value = ActiveStatusText
                             Me.Enabled = False '他操作ロック
                             TimerClickProcess.Start()
@@ -223,13 +223,13 @@ Partial Public Class SettingsForm
                                     ' index the grid row was removed from, so grid row N and array
                                     ' position N keep describing the same entry. A new per-row
                                     ' array needs its own line here.
-                                    DialogHelper.RemoveArrayElement(e.RowIndex, EditedSettings.Groups(nameColumnIndex).AreaNames)
-                                    DialogHelper.RemoveArrayElement(e.RowIndex, EditedSettings.Groups(nameColumnIndex).ShortCutKeys)
-                                    DialogHelper.RemoveArrayElement(e.RowIndex, EditedSettings.Groups(nameColumnIndex).SizesX)
-                                    DialogHelper.RemoveArrayElement(e.RowIndex, EditedSettings.Groups(nameColumnIndex).SizesY)
-                                    DialogHelper.RemoveArrayElement(e.RowIndex, EditedSettings.Groups(nameColumnIndex).PositionsX)
-                                    DialogHelper.RemoveArrayElement(e.RowIndex, EditedSettings.Groups(nameColumnIndex).PositionsY)
-                                    DialogHelper.RemoveArrayElement(e.RowIndex, EditedSettings.Groups(nameColumnIndex).ProcessNames)
+                                    DialogHelper.RemoveArrayElement(e.RowIndex, EditedSettings.Groups(groupIndex).AreaNames)
+                                    DialogHelper.RemoveArrayElement(e.RowIndex, EditedSettings.Groups(groupIndex).ShortCutKeys)
+                                    DialogHelper.RemoveArrayElement(e.RowIndex, EditedSettings.Groups(groupIndex).SizesX)
+                                    DialogHelper.RemoveArrayElement(e.RowIndex, EditedSettings.Groups(groupIndex).SizesY)
+                                    DialogHelper.RemoveArrayElement(e.RowIndex, EditedSettings.Groups(groupIndex).PositionsX)
+                                    DialogHelper.RemoveArrayElement(e.RowIndex, EditedSettings.Groups(groupIndex).PositionsY)
+                                    DialogHelper.RemoveArrayElement(e.RowIndex, EditedSettings.Groups(groupIndex).ProcessNames)
 
                                     ' データ変更フラグON メモリーとGridView（直接変更したデータ）を同期化
                                     Scale.IsEdited = True
@@ -246,21 +246,21 @@ Partial Public Class SettingsForm
     ''' <summary>
     ''' GridViewのデータがソートされた場合の処理（ソート後のRowIndexはソート前のRowIndexになっている。そのため処理を選別したい）
     ''' </summary>
-    Private Sub OnFormLoadSyncGrid(sender As Object, e As EventArgs) Handles DataGridViewSettingArea.Sorted
+    Private Sub OnSettingAreaSorted(sender As Object, e As EventArgs) Handles DataGridViewSettingArea.Sorted
         ' After a sort the grid rows are in their new order, so every per-row array is rewritten
         ' from the cell texts, row by row. Any exception ends the loop silently, leaving earlier
         ' rows rewritten and later rows as they were.
         Try
-            Dim nameColumnIndex As Integer = GetSelectedGroupIndex(EditedSettings)
+            Dim groupIndex As Integer = GetSelectedGroupIndex(EditedSettings)
             'Gridの各Rowから設定値を取得しListへ格納
             For loopRowIndex As Integer = 0 To DataGridViewSettingArea.RowCount - 1
                 'Column0：設定名
-                EditedSettings.Groups(nameColumnIndex).AreaNames(loopRowIndex) = CStr(DataGridViewSettingArea.Rows(loopRowIndex).Cells(0).Value)
+                EditedSettings.Groups(groupIndex).AreaNames(loopRowIndex) = CStr(DataGridViewSettingArea.Rows(loopRowIndex).Cells(0).Value)
                 'Column1：ウィンドウ設定（横座標と縦座標）
                 If DataGridViewSettingArea.Rows(loopRowIndex).Cells(1).Value.Equals(" - ") Then
                     '" - "が設定された場合は"99999"をセット XY値を除去
-                    EditedSettings.Groups(nameColumnIndex).PositionsX(loopRowIndex) = 99999   'X座標
-                    EditedSettings.Groups(nameColumnIndex).PositionsY(loopRowIndex) = 99999   'Y座標
+                    EditedSettings.Groups(groupIndex).PositionsX(loopRowIndex) = 99999   'X座標
+                    EditedSettings.Groups(groupIndex).PositionsY(loopRowIndex) = 99999   'Y座標
                 Else        'それ以外（座標と座標が入っていた場合）
                     ' The cell holds "X, Y" as written by the click handler, for example "120,
                     ' 45". Trim removes the padding, so the parts parse to 120 and 45. A part that
@@ -271,25 +271,25 @@ Partial Public Class SettingsForm
                     Dim X_return As Integer
                     Dim validX As Boolean = Integer.TryParse(Trim(LocationXY(0)), X_return)
                     If validX = True Then
-                        EditedSettings.Groups(nameColumnIndex).PositionsX(loopRowIndex) = X_return     'X座標
+                        EditedSettings.Groups(groupIndex).PositionsX(loopRowIndex) = X_return     'X座標
                     Else
-                        EditedSettings.Groups(nameColumnIndex).PositionsX(loopRowIndex) = 99999        'X座標
+                        EditedSettings.Groups(groupIndex).PositionsX(loopRowIndex) = 99999        'X座標
                     End If
 
                     Dim Y_return As Integer
                     Dim validY As Boolean = Integer.TryParse(Trim(LocationXY(1)), Y_return)
                     If validY = True Then
-                        EditedSettings.Groups(nameColumnIndex).PositionsY(loopRowIndex) = Y_return     'Y座標
+                        EditedSettings.Groups(groupIndex).PositionsY(loopRowIndex) = Y_return     'Y座標
                     Else
-                        EditedSettings.Groups(nameColumnIndex).PositionsY(loopRowIndex) = 99999       'Y座標
+                        EditedSettings.Groups(groupIndex).PositionsY(loopRowIndex) = 99999       'Y座標
                     End If
                 End If
 
                 'Column2：ウィンドウ設定（幅と高さ）
                 If DataGridViewSettingArea.Rows(loopRowIndex).Cells(2).Value.Equals(" - ") Then
                     '" - "が設定された場合は"0"をセット XY値を除去
-                    EditedSettings.Groups(nameColumnIndex).SizesX(loopRowIndex) = 0                 '幅
-                    EditedSettings.Groups(nameColumnIndex).SizesY(loopRowIndex) = 0                '高さ
+                    EditedSettings.Groups(groupIndex).SizesX(loopRowIndex) = 0                 '幅
+                    EditedSettings.Groups(groupIndex).SizesY(loopRowIndex) = 0                '高さ
                 Else        '数字が入っていた場合
                     ' Parsed the same way as the position column, with 0 as the fallback for each
                     ' part.
@@ -298,24 +298,24 @@ Partial Public Class SettingsForm
                     Dim SW_return As Integer
                     Dim validSW As Boolean = Integer.TryParse(Trim(W_H(0)), SW_return)
                     If validSW = True Then
-                        EditedSettings.Groups(nameColumnIndex).SizesX(loopRowIndex) = SW_return    '幅
+                        EditedSettings.Groups(groupIndex).SizesX(loopRowIndex) = SW_return    '幅
                     Else
-                        EditedSettings.Groups(nameColumnIndex).SizesX(loopRowIndex) = 0            '幅
+                        EditedSettings.Groups(groupIndex).SizesX(loopRowIndex) = 0            '幅
                     End If
                     Dim SH_return As Integer
                     Dim validSH As Boolean = Integer.TryParse(Trim(W_H(1)), SH_return)
                     If validSH = True Then
-                        EditedSettings.Groups(nameColumnIndex).SizesY(loopRowIndex) = SH_return   '高さ
+                        EditedSettings.Groups(groupIndex).SizesY(loopRowIndex) = SH_return   '高さ
                     Else
-                        EditedSettings.Groups(nameColumnIndex).SizesY(loopRowIndex) = 0           '高さ
+                        EditedSettings.Groups(groupIndex).SizesY(loopRowIndex) = 0           '高さ
                     End If
                 End If
 
                 'Column3：キー割り当て
-                EditedSettings.Groups(nameColumnIndex).ShortCutKeys(loopRowIndex) = Replace(CStr(DataGridViewSettingArea.Rows(loopRowIndex).Cells(3).Value), "なし", "")
+                EditedSettings.Groups(groupIndex).ShortCutKeys(loopRowIndex) = Replace(CStr(DataGridViewSettingArea.Rows(loopRowIndex).Cells(3).Value), "なし", "")
 
                 'Column4：プロセス名
-                EditedSettings.Groups(nameColumnIndex).ProcessNames(loopRowIndex) = Replace(CStr(DataGridViewSettingArea.Rows(loopRowIndex).Cells(4).Value), DefaultGroupName, "")
+                EditedSettings.Groups(groupIndex).ProcessNames(loopRowIndex) = Replace(CStr(DataGridViewSettingArea.Rows(loopRowIndex).Cells(4).Value), DefaultGroupName, "")
             Next
 
         Catch ex As Exception

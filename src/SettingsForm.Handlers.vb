@@ -143,7 +143,7 @@ Partial Public Class SettingsForm
             End
         End Try
     End Sub
-    Private Sub LoadSettings(sender As Object, e As EventArgs) Handles ButtonOK.Click
+    Private Sub OnOkClick(sender As Object, e As EventArgs) Handles ButtonOK.Click
         Try
             ' With a ScratchBuffer length under 7, more than one grid row is refused; otherwise
             ' the default group at index 0 is forced.
@@ -180,7 +180,7 @@ Partial Public Class SettingsForm
         ' This runs even after an error, restoring the wait icon while hooks are active.
         If Scale.IsWaiting Then _magnetWindow.ButtonRun.BackgroundImage = ResourceAccessor.Wait.ToBitmap
     End Sub
-    Private Sub SaveAndHide(sender As Object, e As EventArgs) Handles ButtonCancel.Click
+    Private Sub OnCancelClick(sender As Object, e As EventArgs) Handles ButtonCancel.Click
         ' Cancel reverses the copy direction, putting the loaded values back over the edits.
         Config.CopySettingsGroups(LoadedSettings, EditedSettings, False)
         Config.CopySettingsGroups(LoadedSettings, EditedSettings, True)
@@ -228,7 +228,7 @@ Partial Public Class SettingsForm
 
         End Try
     End Sub
-    Private Sub OnSettingAreaCellEndEdit(sender As Object, e As DataGridViewCellEventArgs)
+    Private Sub OnSettingAreaCellValueChanged(sender As Object, e As DataGridViewCellEventArgs)
         Try
             Dim groupIndex As Integer = GetSelectedGroupIndex(EditedSettings)
             ' Only column 0 edits are kept, written to AreaNames at the same row index of the

@@ -108,7 +108,7 @@ Partial Public Class SettingsForm
             ' (Sizeの初期値が移動後のSizeと見なされてしまう) - 2015/01/11 CHANGED
             ' (Sizeの初期値が原因ではなく、Resize系のイベントが呼ばれる条件が両者で異なるが原因) - 2015/01/12 CHANGED
 
-            ButtonRegist.Location = New Point(Me.Size.Width - ButtonExit.Width - ButtonCancelTabIndex - ButtonRegist.Width - RightMargin, ButtonRegist.Location.Y)
+            ButtonRegist.Location = New Point(Me.Size.Width - ButtonExit.Width - ButtonGap - ButtonRegist.Width - RightMargin, ButtonRegist.Location.Y)
             ' Exit is right-aligned 35 px from the form's edge and Regist sits 11 px to its left.
             ' With width 600 and both buttons 80 wide, Exit X = 485 and Regist X = 394.
             ButtonExit.Location = New Point(Me.Size.Width - ButtonExit.Width - RightMargin, ButtonExit.Location.Y)
@@ -147,7 +147,7 @@ Partial Public Class SettingsForm
                 ' Centers the buttons vertically on the combo box. A 30 px button beside a 24 px
                 ' combo box starts 3 px higher. The Double result is rounded when stored in p.
                 p = ComboBoxSettingsGroup.Location.Y - (ButtonAddSettingsGroup.Height - ComboBoxSettingsGroup.Height) / 2
-                ButtonAddSettingsGroup.Location = New Point(ComboBoxSettingsGroup.Location.X + ComboBoxSettingsGroup.Width + ButtonCancelTabIndex, p)
+                ButtonAddSettingsGroup.Location = New Point(ComboBoxSettingsGroup.Location.X + ComboBoxSettingsGroup.Width + ButtonGap, p)
                 ' The extra 22 equals the 11 px gap after the combo box plus another 11 px gap
                 ' between Add and Del.
                 ButtonDelSettingsGroup.Location = New Point(ComboBoxSettingsGroup.Location.X + ComboBoxSettingsGroup.Width + ButtonAddSettingsGroup.Width + 22, p)
@@ -167,7 +167,7 @@ Partial Public Class SettingsForm
             p = DataGridViewSettingArea.Location.Y + DataGridViewSettingArea.Size.Height + 12
             ' ButtonNew keeps its designer X and only follows the grid's bottom edge.
             ButtonNew.Location = New Point(ButtonNew.Location.X, p)
-            ButtonOK.Location = New Point(Me.Size.Width - ButtonCancel.Width - ButtonCancelTabIndex - ButtonOK.Width - RightMargin, p)
+            ButtonOK.Location = New Point(Me.Size.Width - ButtonCancel.Width - ButtonGap - ButtonOK.Width - RightMargin, p)
             ButtonCancel.Location = New Point(Me.Size.Width - ButtonCancel.Width - RightMargin, p)
 
             ' The size is written on every Resize, so EditedSettings always holds the latest form
@@ -187,7 +187,7 @@ Partial Public Class SettingsForm
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub CheckSettingRows(sender As Object, e As EventArgs) Handles ButtonNew.Click
+    Private Sub OnNewClick(sender As Object, e As EventArgs) Handles ButtonNew.Click
         Try
             ' データグリッドビューの行数が上限以上である場合
             If DataGridViewSettingArea.Rows.Count >= 64 Then

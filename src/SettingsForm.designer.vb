@@ -147,7 +147,7 @@ Partial Class SettingsForm
         Me.ButtonCancel.MinimumSize = New System.Drawing.Size(86, 32)
         Me.ButtonCancel.Name = "ButtonCancel"
         Me.ButtonCancel.Size = New System.Drawing.Size(86, 32)
-        Me.ButtonCancel.TabIndex = ButtonCancelTabIndex
+        Me.ButtonCancel.TabIndex = 11
         Me.ButtonCancel.Text = "取消"
         Me.ButtonCancel.UseVisualStyleBackColor = True
         '
@@ -275,7 +275,7 @@ Partial Class SettingsForm
         Me.PanelSerialID.Margin = New System.Windows.Forms.Padding(3, 4, 3, 4)
         Me.PanelSerialID.Name = "PanelSerialID"
         Me.PanelSerialID.Size = New System.Drawing.Size(112, 26)
-        Me.PanelSerialID.TabIndex = ButtonCancelTabIndex
+        Me.PanelSerialID.TabIndex = 11
         Me.PanelSerialID.Visible = False
         '
         'LabelSerialID

@@ -5,25 +5,15 @@ Partial Public Class SettingsForm
 #Region "Const"
 #Region "定数(画面項目)"
 	Private Const RightMargin As Integer = 35
-	Private Const ButtonCancelTabIndex As Integer = 11
+	Private Const ButtonGap As Integer = 11
 
 	Private Const GridRightMargin As Integer = 56
-	Private Const UnusedIntConstant3 As Integer = 121
-	Private Const UnusedIntConstant4 As Integer = 18
 	Private Const CheckBoxIndent As Integer = 33
-	Private Const UnusedIntConstant6 As Integer = 6
-	Private Const UnusedIntConstant7 As Integer = 18
-	Private Const UnusedIntConstant8 As Integer = 0
-	Private Const UnusedIntConstant9 As Integer = 1
-	Private Const UnusedIntConstant10 As Integer = 2
-	Private Const UnusedIntConstant11 As Integer = 3
-	Private Const UnusedIntConstant12 As Integer = 4
 	Private Const SettingNameHeaderText As String = "設定名"
 	Private Const LocationHeaderText As String = "位置(X, Y)"
 	Private Const SizeHeaderText As String = "サイズ(W, H)"
 	Private Const ShortcutKeyHeaderText As String = "割当キー"
 	Private Const TargetProcessHeaderText As String = "対象プロセス"
-	Private Const UnusedIntConstant13 As Integer = 1
 	Private Const DefaultGroupName As String = "デフォルト"
 	Private Const ActiveStatusText As String = "設定中"
 
@@ -134,7 +124,7 @@ Partial Public Class SettingsForm
 			Me._registrationForm.Visible = False
 
 			'イベント設定
-			AddHandler Me.DataGridViewSettingArea.CellValueChanged, AddressOf OnSettingAreaCellEndEdit
+			AddHandler Me.DataGridViewSettingArea.CellValueChanged, AddressOf OnSettingAreaCellValueChanged
 
 			' The file list is taken once, from the folder of the main environment file, before
 			' any settings are read. If that folder is missing, the call throws and the Catch
@@ -202,7 +192,7 @@ Partial Public Class SettingsForm
 			Me.DataGridViewSettingArea.TabIndex = 8
 			Me.ButtonNew.TabIndex = 9
 			Me.ButtonOK.TabIndex = 10
-			Me.ButtonCancel.TabIndex = ButtonCancelTabIndex
+			Me.ButtonCancel.TabIndex = 11
 			Me.LabelSerialID.TabIndex = 12
 			Me.ButtonRegist.TabIndex = 13
 			Me.ButtonExit.TabIndex = 14
