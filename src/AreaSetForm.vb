@@ -102,7 +102,7 @@ Public Class AreaSetForm
     ''' <summary>
     ''' ProcessDialogKey and focus handling read this field.
     ''' </summary>
-    Friend Mode As Integer = 0 '設定対象 No:0 Location:1 Size:2
+    Friend Mode As Integer = ModeNone '設定対象 No:0 Location:1 Size:2
     Friend _pendingInitialResize As Boolean = True '初回表示時の補正処理用フラグ
     ''' <summary>
     ''' Outer form size minus these values gives the frame size. ApplyScale recomputes them from the
@@ -125,7 +125,7 @@ Public Class AreaSetForm
     ''' </summary>
     Private changeWidthNowTextBoxSizeXTextChanged As Boolean = False '幅TextBoxの変更処理中フラグ
     Private changeHeightNowTextBoxSizeYTextChanged As Boolean = False '高さTextBoxの変更処理中フラグ
-    Private Form1CastValue As SettingsForm
+    Private ownerForm As SettingsForm
 #End Region '変数(非公開)
 #End Region '変数
 
@@ -162,19 +162,19 @@ Public Class AreaSetForm
     ''' <param name="e">イベント発生時の状態</param>
     Private Sub C00_Form_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' The owner must be a SettingsForm. With no owner or another type, the first use of
-        ' Form1CastValue throws and the rest of Load is skipped. ChangeSizeNow then stays True, so
+        ' ownerForm throws and the rest of Load is skipped. ChangeSizeNow then stays True, so
         ' Resize and the size TextChanged handlers keep ignoring changes.
         Try
 
             'オーナーフォーム取得
-            Form1CastValue = CType(Owner, SettingsForm)
+            ownerForm = CType(Owner, SettingsForm)
 
             '表示倍率による補正値の設定
-            Call ApplyScale(Form1CastValue.Scale.ScaleFactor)
+            Call ApplyScale(ownerForm.Scale.ScaleFactor)
 
             ' This minimum holds only while C06_btn_pos runs. It is replaced right after by the
             ' limits below.
-            Me.MinimumSize = New Size(CInt(BasePaddingX * Form1CastValue.Scale.ScaleFactor + WidthAdjustValue), CInt(BasePaddingY * Form1CastValue.Scale.ScaleFactor + HeightAdjustValue))
+            Me.MinimumSize = New Size(CInt(BasePaddingX * ownerForm.Scale.ScaleFactor + WidthAdjustValue), CInt(BasePaddingY * ownerForm.Scale.ScaleFactor + HeightAdjustValue))
 
             'ボタンの位置を調整
             Call C06_btn_pos()
@@ -244,11 +244,11 @@ Public Class AreaSetForm
         Handles ButtonOK.Click
 
         ' Position is the form's outer top-left corner, while size is the frame size without the
-        ' adjust values. If Form1CastValue is Nothing, the exception is swallowed, DialogResult is
+        ' adjust values. If ownerForm is Nothing, the exception is swallowed, DialogResult is
         ' not set and the form stays open.
         Try
             '呼び出し元に結果を返す
-            With Form1CastValue.LocationDialog
+            With ownerForm.LocationDialog
                 'サイズを反映
                 .ResultWidth = Me.sizeWidthRnd
                 .ResultHeight = Me.sizeHeightRnd
@@ -288,7 +288,7 @@ Public Class AreaSetForm
         Try
             '質問メッセージを表示
             If Windows.Forms.DialogResult.Yes = _
-                MessageBox.Show(Form1CastValue.Config.GetMessage(206), _
+                MessageBox.Show(ownerForm.Config.GetMessage(206), _
                                 Application.ProductName, _
                                 MessageBoxButtons.YesNo, _
                                 MessageBoxIcon.Exclamation) Then
@@ -338,10 +338,10 @@ Public Class AreaSetForm
 
                 ' Text box fonts are 12 pt times the scale factor, matching the 12 pt designer
                 ' font at 1.0. At 1.5 they become 18 pt.
-                TextBoxLocationX.Font = New Font("ＭＳ ゴシック", CSng(12.0! * Form1CastValue.Scale.ScaleFactor))
-                TextBoxLocationY.Font = New Font("ＭＳ ゴシック", CSng(12.0! * Form1CastValue.Scale.ScaleFactor))
-                TextBoxSizeWidth.Font = New Font("ＭＳ ゴシック", CSng(12.0! * Form1CastValue.Scale.ScaleFactor))
-                TextBoxSizeHeight.Font = New Font("ＭＳ ゴシック", CSng(12.0! * Form1CastValue.Scale.ScaleFactor))
+                TextBoxLocationX.Font = New Font("ＭＳ ゴシック", CSng(12.0! * ownerForm.Scale.ScaleFactor))
+                TextBoxLocationY.Font = New Font("ＭＳ ゴシック", CSng(12.0! * ownerForm.Scale.ScaleFactor))
+                TextBoxSizeWidth.Font = New Font("ＭＳ ゴシック", CSng(12.0! * ownerForm.Scale.ScaleFactor))
+                TextBoxSizeHeight.Font = New Font("ＭＳ ゴシック", CSng(12.0! * ownerForm.Scale.ScaleFactor))
 
                 '枠サイズの設定
                 ApplySize(sizeWidthRnd, sizeHeightRnd)
@@ -349,10 +349,10 @@ Public Class AreaSetForm
                 'ボタンの位置を調整
                 C06_btn_pos()
 
-                If Mode = 1 Then
+                If Mode = ModeLocation Then
                     'フォーカス設定
                     TextBoxLocationX.Focus()
-                ElseIf Mode = 2 Then
+                ElseIf Mode = ModeSize Then
                     'フォーカス設定
                     TextBoxSizeWidth.Focus()
                 End If
@@ -371,9 +371,9 @@ Public Class AreaSetForm
         Try
             ' ApplyScale and C06_btn_pos run after the owner call and read the owner's
             ' Scale.ScaleFactor. MinimumSize, MaximumSize and the frame size are left as they were.
-            Form1CastValue.RefreshScaleFactor()
+            ownerForm.RefreshScaleFactor()
 
-            ApplyScale(Form1CastValue.Scale.ScaleFactor)
+            ApplyScale(ownerForm.Scale.ScaleFactor)
 
             C06_btn_pos()
         Catch ex As Exception
@@ -445,33 +445,33 @@ Public Class AreaSetForm
         Try
             '位置・サイズのTextBoxの位置を設定
             TextBoxLocationX.Location = _
-            New Point(ButtonRndLocation.Location.X + ButtonRndLocation.Width + CInt(HorizontalGap * Form1CastValue.Scale.ScaleFactor), _
+            New Point(ButtonRndLocation.Location.X + ButtonRndLocation.Width + CInt(HorizontalGap * ownerForm.Scale.ScaleFactor), _
                       CInt(ButtonRndLocation.Location.Y + ((ButtonRndLocation.Height - TextBoxLocationX.Height) / 2)))
             TextBoxLocationY.Location = _
-            New Point(ButtonRndLocation.Location.X + ButtonRndLocation.Width + TextBoxLocationX.Width + CInt(HorizontalGap * 2 * Form1CastValue.Scale.ScaleFactor), _
+            New Point(ButtonRndLocation.Location.X + ButtonRndLocation.Width + TextBoxLocationX.Width + CInt(HorizontalGap * 2 * ownerForm.Scale.ScaleFactor), _
                       CInt(ButtonRndLocation.Location.Y + ((ButtonRndLocation.Height - TextBoxLocationY.Height) / 2)))
 
             TextBoxSizeWidth.Location = _
-            New Point(ButtonRndSize.Location.X + ButtonRndSize.Width + CInt(HorizontalGap * Form1CastValue.Scale.ScaleFactor), _
+            New Point(ButtonRndSize.Location.X + ButtonRndSize.Width + CInt(HorizontalGap * ownerForm.Scale.ScaleFactor), _
                       CInt(ButtonRndSize.Location.Y + ((ButtonRndSize.Height - TextBoxSizeWidth.Height) / 2)))
             TextBoxSizeHeight.Location = _
-            New Point(ButtonRndSize.Location.X + ButtonRndSize.Width + TextBoxSizeHeight.Width + CInt(HorizontalGap * 2 * Form1CastValue.Scale.ScaleFactor), _
+            New Point(ButtonRndSize.Location.X + ButtonRndSize.Width + TextBoxSizeHeight.Width + CInt(HorizontalGap * 2 * ownerForm.Scale.ScaleFactor), _
                       CInt(ButtonRndSize.Location.Y + ((ButtonRndSize.Height - TextBoxSizeHeight.Height) / 2)))
 
             'ボタンの位置を設定
             ButtonCancel.Location = _
-                New Point(Me.Size.Width - ButtonCancel.Width - (CInt(HorizontalGap * Form1CastValue.Scale.ScaleFactor)), _
-                               Me.Height - ButtonCancel.Height - (CInt(HorizontalGap * 2 * Form1CastValue.Scale.ScaleFactor)))
+                New Point(Me.Size.Width - ButtonCancel.Width - (CInt(HorizontalGap * ownerForm.Scale.ScaleFactor)), _
+                               Me.Height - ButtonCancel.Height - (CInt(HorizontalGap * 2 * ownerForm.Scale.ScaleFactor)))
             ' OK and None are also offset by Cancel's width, leaving LayoutMarginY times the
             ' factor between neighbours. For a 400x250 form at scale 1.0: Cancel X is 287, OK X is
             ' 400 - 86 - 86 - 34 = 194 and None X is 101. All three sit at Y = 250 - 33 - 54 =
             ' 163.
             ButtonOK.Location = _
-                New Point(Me.Size.Width - ButtonCancel.Width - ButtonOK.Width - (CInt((HorizontalGap + LayoutMarginY) * Form1CastValue.Scale.ScaleFactor)), _
-                               Me.Height - ButtonOK.Height - (CInt(HorizontalGap * 2 * Form1CastValue.Scale.ScaleFactor)))
+                New Point(Me.Size.Width - ButtonCancel.Width - ButtonOK.Width - (CInt((HorizontalGap + LayoutMarginY) * ownerForm.Scale.ScaleFactor)), _
+                               Me.Height - ButtonOK.Height - (CInt(HorizontalGap * 2 * ownerForm.Scale.ScaleFactor)))
             ButtonNone.Location = _
-                New Point(Me.Size.Width - ButtonCancel.Width - ButtonOK.Width - ButtonNone.Width - (CInt((HorizontalGap + LayoutMarginY * 2) * Form1CastValue.Scale.ScaleFactor)), _
-                               Me.Height - ButtonNone.Height - (CInt(HorizontalGap * 2 * Form1CastValue.Scale.ScaleFactor)))
+                New Point(Me.Size.Width - ButtonCancel.Width - ButtonOK.Width - ButtonNone.Width - (CInt((HorizontalGap + LayoutMarginY * 2) * ownerForm.Scale.ScaleFactor)), _
+                               Me.Height - ButtonNone.Height - (CInt(HorizontalGap * 2 * ownerForm.Scale.ScaleFactor)))
 
         Catch ex As Exception
             '例外は無視する
@@ -504,8 +504,8 @@ Public Class AreaSetForm
             ' Rounding is done by the owner's helper. The new Location raises Move, which updates
             ' the position boxes.
             Location = _
-                New Point(Form1CastValue.DialogHelper.Api.RoundToPrecision(Me.Location.X, 1), _
-                          Form1CastValue.DialogHelper.Api.RoundToPrecision(Me.Location.Y, 1))
+                New Point(ownerForm.DialogHelper.Api.RoundToPrecision(Me.Location.X, 1), _
+                          ownerForm.DialogHelper.Api.RoundToPrecision(Me.Location.Y, 1))
         Catch ex As Exception
             '例外は無視する
         End Try
@@ -556,8 +556,8 @@ Public Class AreaSetForm
 
             ' ApplySize may clamp the rounded values, so the boxes below show sizeWidthRnd and
             ' sizeHeightRnd rather than the rounded numbers.
-            roundedWidth = Form1CastValue.DialogHelper.Api.RoundToPrecision(Me.sizeWidthRnd, 1)
-            roundedHeight = Form1CastValue.DialogHelper.Api.RoundToPrecision(Me.sizeHeightRnd, 1)
+            roundedWidth = ownerForm.DialogHelper.Api.RoundToPrecision(Me.sizeWidthRnd, 1)
+            roundedHeight = ownerForm.DialogHelper.Api.RoundToPrecision(Me.sizeHeightRnd, 1)
 
             'サイズを反映
             ApplySize(roundedWidth, roundedHeight)
@@ -689,7 +689,7 @@ Public Class AreaSetForm
             Select Case Mode
                 ' Outside size mode every other dialog key is reported handled and dropped, so Tab
                 ' and arrow navigation do nothing. In size mode the base handling runs.
-                Case 2
+                Case ModeSize
                     ret = MyBase.ProcessDialogKey(keyData)
 
                 Case Else
@@ -713,9 +713,9 @@ Public Class AreaSetForm
     Private Sub C16_FormKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         Try
             ' KeyPreview is on, so this sees keys before the focused control. Mode is read from
-            ' Form1CastValue.LocationDialog, not from this form's Mode field.
-            Select Case Form1CastValue.LocationDialog.Mode
-                Case 1
+            ' ownerForm.LocationDialog, not from this form's Mode field.
+            Select Case ownerForm.LocationDialog.Mode
+                Case ModeLocation
 
                     ' Only the top-left corner is tested, against the screen that contains it, and
                     ' the test comes before the step. The form can therefore end up one step (1 or
@@ -780,7 +780,7 @@ Public Class AreaSetForm
 
                     End Select
 
-                Case 2
+                Case ModeSize
 
                     'TextBoxの変更処理中と設定
                     Me.changeWidthNowTextBoxSizeXTextChanged = True
@@ -1082,10 +1082,10 @@ Public Class AreaSetForm
                 Me._pendingInitialResize = False
             End If
 
-            If Mode = 1 Then
+            If Mode = ModeLocation Then
                 'フォーカス設定
                 TextBoxLocationX.Focus()
-            ElseIf Mode = 2 Then
+            ElseIf Mode = ModeSize Then
                 'フォーカス設定
                 TextBoxSizeWidth.Focus()
             End If

@@ -28,8 +28,8 @@ Partial Public Class SettingsForm
                             LocationDialog.ToolTipHelp.SetToolTip(LocationDialog.ButtonNone, Config.GetMessage(107))
                             LocationDialog.LabelDetailHelp.Text = Config.GetMessage(1)
 
-                            LocationDialog.Mode = 1 '選択された設定項目をコピー
-                            LocationDialog.LabelSetting.Text = "位置設定"
+                            LocationDialog.Mode = AreaSetForm.ModeLocation
+                            LocationDialog.LabelSetting.Text = AreaSetForm.LocationSettingTitle
                             LocationDialog.ButtonRndLocation.Enabled = True
                             LocationDialog.ButtonRndSize.Enabled = False
                             GridView_Location_Selected(1, e)
@@ -100,8 +100,8 @@ Partial Public Class SettingsForm
                             LocationDialog.ToolTipHelp.SetToolTip(LocationDialog.ButtonNone, Config.GetMessage(108))
                             LocationDialog.LabelDetailHelp.Text = Config.GetMessage(2)
 
-                            LocationDialog.Mode = 2 '選択された設定項目をコピー
-                            LocationDialog.LabelSetting.Text = "サイズ設定"
+                            LocationDialog.Mode = AreaSetForm.ModeSize
+                            LocationDialog.LabelSetting.Text = AreaSetForm.SizeSettingTitle
                             LocationDialog.ButtonRndLocation.Enabled = False
                             LocationDialog.ButtonRndSize.Enabled = True
 

@@ -1,11 +1,11 @@
 Public Class ShortcutKeyForm
     Friend ShortCutKey As String = ""
-    Private Modoki As SettingsForm
+    Private ownerForm As SettingsForm
     Private Const WS_EX_TOOLWINDOW As Integer = &H80
     Private Sub Setting_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' The owner must be a SettingsForm, because every handler reaches through it.
-        Modoki = Me.Owner
-        TextBoxShortCutKey.Text = Modoki.HookWindow.ShortCutKey
+        ownerForm = Me.Owner
+        TextBoxShortCutKey.Text = ownerForm.HookWindow.ShortCutKey
         With ToolTipHelp
             .UseFading = True
             .UseAnimation = True
@@ -31,39 +31,39 @@ Public Class ShortcutKeyForm
     End Sub
 
     Private Sub ButtonNone_Click(sender As Object, e As EventArgs) Handles ButtonNone.Click
-        Modoki.HookWindow.ShortCutKey = ""
+        ownerForm.HookWindow.ShortCutKey = ""
         ' No tells the caller the shortcut was cleared, which is different from OK.
         Me.DialogResult = System.Windows.Forms.DialogResult.No
     End Sub
 
     Private Sub ButtonOK_Click(sender As Object, e As EventArgs) Handles ButtonOK.Click
         Try
-            Dim iSelectedNumber As Integer = Modoki.GetSelectedGroupIndex(Modoki.EditedSettings)
+            Dim iSelectedNumber As Integer = ownerForm.GetSelectedGroupIndex(ownerForm.EditedSettings)
             If TextBoxShortCutKey.Text = "なし" Or String.IsNullOrEmpty(TextBoxShortCutKey.Text) Then
-                Modoki.HookWindow.ShortCutKey = ""
+                ownerForm.HookWindow.ShortCutKey = ""
             Else
                 ' This checks the recorded shortcut rather than the text box. The two stay equal
                 ' because of the TextChanged handler.
-                If Modoki.HookWindow.ShortCutKey.IndexOf("[Alt]") = -1 AndAlso
-                    Modoki.HookWindow.ShortCutKey.IndexOf("[Ctrl]") = -1 AndAlso
-                    Modoki.HookWindow.ShortCutKey.IndexOf("[Shift]") = -1 Then
-                    Modoki.DialogHelper.ShowMessage(Modoki.Config.GetMessage(202), MessageBoxIcon.Error)
+                If ownerForm.HookWindow.ShortCutKey.IndexOf("[Alt]") = -1 AndAlso
+                    ownerForm.HookWindow.ShortCutKey.IndexOf("[Ctrl]") = -1 AndAlso
+                    ownerForm.HookWindow.ShortCutKey.IndexOf("[Shift]") = -1 Then
+                    ownerForm.DialogHelper.ShowMessage(ownerForm.Config.GetMessage(202), MessageBoxIcon.Error)
                     ' DialogResult None keeps the dialog open so the user can try another key.
                     Me.DialogResult = DialogResult.None
                     TextBoxShortCutKey.Focus()
                     Exit Sub
                 End If
-                For l As Integer = 0 To Modoki.EditedSettings.Groups(iSelectedNumber).ShortCutKeys.Length - 1
+                For l As Integer = 0 To ownerForm.EditedSettings.Groups(iSelectedNumber).ShortCutKeys.Length - 1
                     ' The entry being edited is skipped, so keeping its own current shortcut is
                     ' not refused as a duplicate.
-                    If Modoki.EditedSettings.Groups(iSelectedNumber).ShortCutKeys(l) = Modoki.HookWindow.ShortCutKey And Not l = Modoki.DataGridViewSettingArea.CurrentRow.Index Then
-                        Modoki.DialogHelper.ShowMessage(Modoki.Config.GetMessage(205), MessageBoxIcon.Error)
+                    If ownerForm.EditedSettings.Groups(iSelectedNumber).ShortCutKeys(l) = ownerForm.HookWindow.ShortCutKey And Not l = ownerForm.DataGridViewSettingArea.CurrentRow.Index Then
+                        ownerForm.DialogHelper.ShowMessage(ownerForm.Config.GetMessage(205), MessageBoxIcon.Error)
                         Me.DialogResult = DialogResult.None
                         TextBoxShortCutKey.Focus()
                         Exit Sub
                     End If
                 Next
-                Modoki.HookWindow.ShortCutKey = TextBoxShortCutKey.Text
+                ownerForm.HookWindow.ShortCutKey = TextBoxShortCutKey.Text
             End If
             Me.DialogResult = DialogResult.OK
         Catch ex As Exception
@@ -76,14 +76,14 @@ Public Class ShortcutKeyForm
 
     Private Sub TextBoxShortCutKey_KeyDown(sender As Object, e As KeyEventArgs) Handles TextBoxShortCutKey.KeyDown
         ' Each key press replaces the whole shortcut with the text built from that key event.
-        Modoki.HookWindow.ShortCutKey = Modoki.DialogHelper.GetKeyText(e)
-        TextBoxShortCutKey.Text = Modoki.HookWindow.ShortCutKey
+        ownerForm.HookWindow.ShortCutKey = ownerForm.DialogHelper.GetKeyText(e)
+        TextBoxShortCutKey.Text = ownerForm.HookWindow.ShortCutKey
     End Sub
 
     Private Sub TextBoxShortCutKey_TextChanged(sender As Object, e As EventArgs) Handles TextBoxShortCutKey.TextChanged
         ' Any text change other than one made by KeyDown is reverted to the recorded shortcut, so
         ' typed or pasted characters never stay. The second assignment leaves the text unchanged,
         ' so no further event follows.
-        TextBoxShortCutKey.Text = Modoki.HookWindow.ShortCutKey
+        TextBoxShortCutKey.Text = ownerForm.HookWindow.ShortCutKey
     End Sub
 End Class
