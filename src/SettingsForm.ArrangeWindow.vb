@@ -173,13 +173,13 @@ Partial Public Class SettingsForm
                 ' TargetDpiX and TargetDpiY receive the DPI of the monitor nearest the target point.
                 data.MonitorHandle = WinApi.MonitorFromWindow(data.WindowHandle, 2)
                 If Not IsNothing(data.MonitorHandle) Then
-                    WinApi.GetDpiForMonitor(data.MonitorHandle, 0, data.WindowDpiX, data.WindowDpiY)
+                    WinApi.GetDpiForMonitor(data.MonitorHandle, WinApi.MonitorDpiType.EffectiveDpi, data.WindowDpiX, data.WindowDpiY)
                     data.MonitorHandle = IntPtr.Zero
                     data.TargetPoint.X = data.LeftPosition
                     data.TargetPoint.Y = data.TopPosition
                     data.MonitorHandle = WinApi.MonitorFromPoint(data.TargetPoint, 2)
                     If Not IsNothing(data.MonitorHandle) Then
-                        WinApi.GetDpiForMonitor(data.MonitorHandle, 0, data.TargetDpiX, data.TargetDpiY)
+                        WinApi.GetDpiForMonitor(data.MonitorHandle, WinApi.MonitorDpiType.EffectiveDpi, data.TargetDpiX, data.TargetDpiY)
                     End If
                 End If
                 data.ScaledWidth = data.Width

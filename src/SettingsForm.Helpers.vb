@@ -1,8 +1,6 @@
 Partial Public Class SettingsForm
     Inherits Form
 
-    Private Const WM_HOTKEY As Integer = &H312
-
     ''' <summary>
     ''' Index of the selected group in GroupNames; a name no longer listed gives the default group 0.
     ''' </summary>
@@ -131,7 +129,7 @@ Partial Public Class SettingsForm
     Friend Sub RefreshScaleFactor()
         Dim dpiX As UInteger = 0
         Dim dpiY As UInteger = 0
-        If WinApi.GetDpiForMonitor(WinApi.MonitorFromWindow(Me.Handle, 2), 0, dpiX, dpiY) = 0 AndAlso dpiX > 0 Then
+        If WinApi.GetDpiForMonitor(WinApi.MonitorFromWindow(Me.Handle, 2), WinApi.MonitorDpiType.EffectiveDpi, dpiX, dpiY) = 0 AndAlso dpiX > 0 Then
             Scale.ScaleFactor = CSng(dpiX / 96)
         End If
     End Sub
@@ -303,7 +301,7 @@ Partial Public Class SettingsForm
     ''' each window ArrangeWindow enables is moved and sized.
     ''' </summary>
     Protected Overrides Sub WndProc(ByRef m As Message)
-        If m.Msg = WM_HOTKEY Then
+        If m.Msg = WinApi.HotkeyMessage Then
             Scale.HotkeyRow = m.WParam.ToInt32()
             Dim windowHandles As New List(Of IntPtr)
             WinApi.EnumWindows(Function(hwnd, lParam)

@@ -81,7 +81,7 @@ Partial Public Class SettingsForm
 			Me.DataGridViewSettingArea.RowTemplate.Height = 24
 			Me.DataGridViewSettingArea.Font = New Font("ＭＳ ゴシック", 12)
 
-			WinApi.SetProcessDpiAwareness(2)
+			WinApi.SetProcessDpiAwareness(WinApi.DpiAwareness.ProcessPerMonitorDpiAware)
 
 			'画面調整
 			Call ScaleControlSizes(Nothing, Nothing)

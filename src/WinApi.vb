@@ -33,13 +33,13 @@ Public Class WinApi
 
 #Region "定数"
 
-    Friend Const WmLegacyCode As Integer = 6
-    Friend Const WmSetCursorCode As Integer = &H300
-    Friend Const WmCursorMoveCode As Integer = &H301
-    Friend Const WmCursorDownCode As Integer = &H302
-    Friend Const WmCursorUpCode As Integer = &H303
-    Friend Const WmCursorDoubleCode As Integer = &H304
-    Friend Const WmCursorWheelCode As Integer = &H312
+    Friend Const ActivateMessage As Integer = 6
+    Friend Const CutMessage As Integer = &H300
+    Friend Const CopyMessage As Integer = &H301
+    Friend Const PasteMessage As Integer = &H302
+    Friend Const ClearMessage As Integer = &H303
+    Friend Const UndoMessage As Integer = &H304
+    Friend Const HotkeyMessage As Integer = &H312
     Friend Const KeyDownMessage As Integer = &H100
     Friend Const KeyUpMessage As Integer = &H101
     ''' <summary>
@@ -753,14 +753,14 @@ Public Class WinApi
 
 #Region "構造体・列挙型"
 
-    Friend Enum ThreadFlags As UInteger
+    Friend Enum KeyEventFlags As UInteger
         KeyDown = 0
         Unicode = 4
         ExtendedKey = 1
         KeyUp = 2
     End Enum
 
-    Friend Structure HardwareInputFields
+    Friend Structure KeyboardInputData
         Dim wVk As UShort
         Dim wScan As UShort
         Dim dwFlags As UInteger
@@ -783,7 +783,7 @@ Public Class WinApi
         Public dwFlags As UInteger
     End Structure
 
-    Friend Enum ProcessingMode As UInteger
+    Friend Enum DpiAwareness As UInteger
         ProcessDpiUnaware = 0
         ProcessSystemDpiAware = 1
         ProcessPerMonitorDpiAware = 2
@@ -1070,7 +1070,7 @@ Public Class WinApi
         Public y As Long
     End Structure
 
-    Friend Enum DisplayMode As Integer
+    Friend Enum MonitorDpiType As Integer
         EffectiveDpi = 0
         AngularDpi = 1
         RawDpi = 2
@@ -1143,10 +1143,10 @@ Public Class WinApi
         <PreserveSig()> Function SetOverlayImage(ByVal iImage As Integer, ByVal iOverlay As Integer) As Integer
         <PreserveSig()> Function Replace(ByVal i As Integer, ByVal hbmImage As IntPtr, ByVal hbmMask As IntPtr) As Integer
         <PreserveSig()> Function AddMasked(ByVal hbmImage As IntPtr, ByVal crMask As Integer, ByRef pi As Integer) As Integer
-        <PreserveSig()> Function Draw(ByRef pimldp As ExtendedWindowData) As Integer
+        <PreserveSig()> Function Draw(ByRef pimldp As ImageListDrawParams) As Integer
         <PreserveSig()> Function Remove(ByVal i As Integer) As Integer
         <PreserveSig()> Function GetIcon(ByVal i As Integer, ByVal flags As Integer, ByRef picon As IntPtr) As Integer
-        <PreserveSig()> Function GetImageInfo(ByVal i As Integer, ByRef pImageInfo As WindowPosition) As Integer
+        <PreserveSig()> Function GetImageInfo(ByVal i As Integer, ByRef pImageInfo As ImageInfo) As Integer
         <PreserveSig()> Function Copy(ByVal iDst As Integer, ByVal punkSrc As IImageList, ByVal iSrc As Integer, ByVal uFlags As Integer) As Integer
         <PreserveSig()> Function Merge(ByVal i1 As Integer, ByVal punk2 As IImageList, ByVal i2 As Integer, ByVal dx As Integer, ByVal dy As Integer, ByRef riid As Guid, ByRef ppv As IntPtr) As Integer
         <PreserveSig()> Function Clone(ByRef riid As Guid, ByRef ppv As IntPtr) As Integer
@@ -1233,24 +1233,24 @@ Public Class WinApi
         <FieldOffset(0)>
         Public mi As MouseInputData
         <FieldOffset(0)>
-        Public ki As HardwareInputFields
+        Public ki As KeyboardInputData
         <FieldOffset(0)>
-        Public hi As KeyboardInputData
+        Public hi As HardwareInputData
     End Structure
 
-    Friend Structure KeyboardInputData
+    Friend Structure HardwareInputData
         Dim uMsg As UInt32
         Dim wParamL As UInt16
         Dim wParamH As UInt16
     End Structure
 
-    Friend Structure WindowPosition
+    Friend Structure ImageInfo
         Dim hbmImage, hbmMask As IntPtr
         Dim cPlanes, cBitsPerPixel As Integer
         Dim rcImage As Rectangle
     End Structure
 
-    Friend Structure ExtendedWindowData
+    Friend Structure ImageListDrawParams
 
         Dim cbSize As Integer
 
