@@ -29,7 +29,6 @@ Partial Public Class SettingsForm
                         ' The loop below fills KeyCodes by ShortCutKeys index, so the selected
                         ' group needs no more ShortCutKeys than AreaNames.
                         ReDim Scale.KeyCodes(LoadedSettings.Groups(Scale.SelectedGroupIndex).AreaNames.Length - 1)
-                        allHooked = True
                         For i As Integer = 0 To LoadedSettings.Groups(Scale.SelectedGroupIndex).ShortCutKeys.Length - 1
                             ' Each slot index doubles as its hook key.
                             Scale.KeyCodes(i) = CType(i, Int16)
@@ -82,7 +81,6 @@ Partial Public Class SettingsForm
                 Scale.IsWaiting = True
                 Dim allHooked = True
                 ReDim Scale.KeyCodes(LoadedSettings.Groups(Scale.SelectedGroupIndex).AreaNames.Length - 1)
-                allHooked = True
                 For i As Integer = 0 To LoadedSettings.Groups(Scale.SelectedGroupIndex).ShortCutKeys.Length - 1
                     Scale.KeyCodes(i) = CType(i, Int16)
                     If Not String.IsNullOrEmpty(LoadedSettings.Groups(Scale.SelectedGroupIndex).ShortCutKeys(i)) Then

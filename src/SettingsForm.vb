@@ -32,8 +32,6 @@ Partial Public Class SettingsForm
 	Private _magnetWindow As FloatingButtonForm
 	Private _registrationForm As RegistrationForm
 	Private _components As System.ComponentModel.IContainer
-	Private _dragOffsetX As Integer
-	Private _dragOffsetY As Integer
 
 	Public Sub New()
 		InitializeComponent()
@@ -62,7 +60,7 @@ Partial Public Class SettingsForm
 			Me.Config.ApplyDefaultSettings(Me.LoadedSettings)
 			Me.Config.ApplyDefaultSettings(Me.EditedSettings)
 			Me.Config.LoadEnvironment(Me.Scale)
-			Me.Config.SizeChangedHandler = New SetBoundsCallback(AddressOf Me.cF_FormBoundsSet)
+			Me.Config.BoundsSetHandler = New SetBoundsCallback(AddressOf Me.cF_FormBoundsSet)
 			Me.Config.StartupHandler = New RefreshCallback(AddressOf Me.cF_FormRefresh)
 			Me.Config.ExitHandler = New RedrawCallback(AddressOf Me.cF_FormRedraw)
 			' Stays True only while the load runs. The Finally block resets it whether or not
@@ -166,7 +164,7 @@ Partial Public Class SettingsForm
 				End
 			End If
 
-			' The auto-wait setting decides the Scale multi-process flag and which icon the
+			' The auto-wait setting decides whether the tool starts waiting and which icon the
 			' floating button shows.
 			If Me.LoadedSettings.IsAutoWait Then
 				Me.Scale.IsWaiting = True
@@ -179,7 +177,7 @@ Partial Public Class SettingsForm
 			Call Me.Config.RaiseExit()
 			Me.cF_GroupSet(Me.LoadedSettings, False)
 			If Me.Scale.IsWaiting Then Me.RegisterActiveGroupHotkeys()
-			Call Me.Config.RaiseSizeChanged()
+			Call Me.Config.RaiseBoundsSet()
 
 			'タブインデックスを手動設定
 			Me.CheckBoxStartup.TabIndex = 1
@@ -254,9 +252,7 @@ Partial Public Class SettingsForm
 				' Centres the floating button on the cursor rather than keeping the grab offset.
 				' For a 64-pixel-wide button with the mouse at X=500, the left edge goes to 500 -
 				' 32 = 468. CInt rounds half to even, so a 65-pixel width also subtracts 32.
-				Me._dragOffsetX = Control.MousePosition.X - CInt(Me._magnetWindow.Width / 2)
-				Me._dragOffsetY = Control.MousePosition.Y - CInt(Me._magnetWindow.Height / 2)
-				Me._magnetWindow.Location = New Point(Me._dragOffsetX, Me._dragOffsetY)
+				Me._magnetWindow.Location = New Point(Control.MousePosition.X - CInt(Me._magnetWindow.Width / 2), Control.MousePosition.Y - CInt(Me._magnetWindow.Height / 2))
 			End If
 		Catch ex As Exception
 		End Try

@@ -115,7 +115,7 @@ Public Class SettingsManager
     '-------------------------------------------------------------------------------
     'メンバー変数宣言
     '-------------------------------------------------------------------------------
-    Friend SizeChangedHandler As SettingsForm.SetBoundsCallback
+    Friend BoundsSetHandler As SettingsForm.SetBoundsCallback
     Friend StartupHandler As SettingsForm.RefreshCallback
     Friend ExitHandler As SettingsForm.RedrawCallback
     Private ownerForm As SettingsForm
@@ -1057,10 +1057,10 @@ Public Class SettingsManager
     '-------------------------------------------------------------------------------
     ' 機能      : 外部イベントメソッドをコール
     '-------------------------------------------------------------------------------
-    Friend Sub RaiseSizeChanged()
+    Friend Sub RaiseBoundsSet()
         ' Both callback arguments are passed as Nothing, and Invoke throws
-        ' NullReferenceException if SizeChangedHandler was never assigned.
-        Me.SizeChangedHandler.Invoke(Nothing, Nothing)
+        ' NullReferenceException if BoundsSetHandler was never assigned.
+        Me.BoundsSetHandler.Invoke(Nothing, Nothing)
     End Sub
 
 End Class

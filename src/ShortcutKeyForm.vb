@@ -38,7 +38,7 @@ Public Class ShortcutKeyForm
 
     Private Sub ButtonOK_Click(sender As Object, e As EventArgs) Handles ButtonOK.Click
         Try
-            Dim iSelectedNumber As Integer = ownerForm.GetSelectedGroupIndex(ownerForm.EditedSettings)
+            Dim groupIndex As Integer = ownerForm.GetSelectedGroupIndex(ownerForm.EditedSettings)
             If TextBoxShortCutKey.Text = "なし" Or String.IsNullOrEmpty(TextBoxShortCutKey.Text) Then
                 ownerForm.HookWindow.ShortCutKey = ""
             Else
@@ -53,10 +53,10 @@ Public Class ShortcutKeyForm
                     TextBoxShortCutKey.Focus()
                     Exit Sub
                 End If
-                For l As Integer = 0 To ownerForm.EditedSettings.Groups(iSelectedNumber).ShortCutKeys.Length - 1
+                For l As Integer = 0 To ownerForm.EditedSettings.Groups(groupIndex).ShortCutKeys.Length - 1
                     ' The entry being edited is skipped, so keeping its own current shortcut is
                     ' not refused as a duplicate.
-                    If ownerForm.EditedSettings.Groups(iSelectedNumber).ShortCutKeys(l) = ownerForm.HookWindow.ShortCutKey And Not l = ownerForm.DataGridViewSettingArea.CurrentRow.Index Then
+                    If ownerForm.EditedSettings.Groups(groupIndex).ShortCutKeys(l) = ownerForm.HookWindow.ShortCutKey And Not l = ownerForm.DataGridViewSettingArea.CurrentRow.Index Then
                         ownerForm.DialogHelper.ShowMessage(ownerForm.Config.GetMessage(205), MessageBoxIcon.Error)
                         Me.DialogResult = DialogResult.None
                         TextBoxShortCutKey.Focus()
