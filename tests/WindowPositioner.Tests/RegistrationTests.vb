@@ -1,4 +1,4 @@
-''' <summary>J11 the serial check stays in force (only refusal is tested), J12 the group name dialog.</summary>
+''' <summary>The serial check stays in force (only refusal is tested), and the group name dialog.</summary>
 Public Class RegistrationTests
 
     Private Const MadeUpSerial As String = "USER01-0123456789ABCDEF0123456789ABCDEF"

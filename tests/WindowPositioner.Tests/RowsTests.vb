@@ -1,4 +1,4 @@
-''' <summary>J5 rows, J6 position and size dialog, J7 shortcut dialog, J8 process pick, J13 help texts.</summary>
+''' <summary>Rows, the position and size dialog, the shortcut dialog, the process pick and the help texts.</summary>
 Public Class RowsTests
 
     Private Const LocationColumn As Integer = 1

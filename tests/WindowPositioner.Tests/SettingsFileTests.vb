@@ -1,4 +1,4 @@
-''' <summary>J1 and J9 saving and reading back, J10 the startup shortcut, through OK, Cancel and the load.</summary>
+''' <summary>Saving and reading back, and the startup shortcut, through OK, Cancel and the load.</summary>
 Public Class SettingsFileTests
 
     <Fact>
@@ -107,7 +107,7 @@ Public Class SettingsFileTests
 
 End Class
 
-''' <summary>J9 Exit, on the program started as its users start it.</summary>
+''' <summary>Exit, on the program started as its users start it.</summary>
 Public Class ProgramTests
 
     ''' <summary>The centre of the first window named name on the screen, from xwininfo.</summary>

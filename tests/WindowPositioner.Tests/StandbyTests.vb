@@ -1,4 +1,4 @@
-''' <summary>J2 standby toggle and J3 positioning, with real X input through the program's own handlers.</summary>
+''' <summary>Standby toggle and positioning, with real X input through the program's own handlers.</summary>
 Public Class StandbyTests
 
     Private Const CtrlShiftA As String = "[Ctrl]+[Shift]+A"

@@ -1,4 +1,4 @@
-''' <summary>J1 start and J4 open settings, through the settings form as Sub Main starts it.</summary>
+''' <summary>Start and opening the settings, through the settings form as Sub Main starts it.</summary>
 Public Class StartTests
 
     <Fact>
