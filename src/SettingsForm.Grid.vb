@@ -16,225 +16,221 @@ Partial Public Class SettingsForm
         If e.RowIndex >= 0 Then
             If e.ColumnIndex >= 0 Then
 
-                If e.RowIndex >= 0 Then
-                    If e.ColumnIndex >= 0 Then
-                        '位置設定
-                        If dgv.Columns(e.ColumnIndex).Name = "colLocation" Then
+                '位置設定
+                If dgv.Columns(e.ColumnIndex).Name = "colLocation" Then
 
-                            ' The dialog is shared between position and size. Each property set
-                            ' here is set the opposite way in the size branch, so a new property
-                            ' must be set in both.
-                            LocationDialog.FormBorderStyle = FormBorderStyle.FixedToolWindow
-                            LocationDialog.ToolTipHelp.SetToolTip(LocationDialog.ButtonNone, Config.GetMessage(107))
-                            LocationDialog.LabelDetailHelp.Text = Config.GetMessage(1)
+                    ' The dialog is shared between position and size. Each property set
+                    ' here is set the opposite way in the size branch, so a new property
+                    ' must be set in both.
+                    LocationDialog.FormBorderStyle = FormBorderStyle.FixedToolWindow
+                    LocationDialog.ToolTipHelp.SetToolTip(LocationDialog.ButtonNone, Config.GetMessage(107))
+                    LocationDialog.LabelDetailHelp.Text = Config.GetMessage(1)
 
-                            LocationDialog.Mode = AreaSetForm.ModeLocation
-                            LocationDialog.LabelSetting.Text = AreaSetForm.LocationSettingTitle
-                            LocationDialog.ButtonRndLocation.Enabled = True
-                            LocationDialog.ButtonRndSize.Enabled = False
-                            GridView_Location_Selected(1, e)
+                    LocationDialog.Mode = AreaSetForm.ModeLocation
+                    LocationDialog.LabelSetting.Text = AreaSetForm.LocationSettingTitle
+                    LocationDialog.ButtonRndLocation.Enabled = True
+                    LocationDialog.ButtonRndSize.Enabled = False
+                    GridView_Location_Selected(1, e)
 
-                            LocationDialog.TextBoxLocationX.ReadOnly = False
-                            LocationDialog.TextBoxLocationY.ReadOnly = False
-                            LocationDialog.TextBoxLocationX.TabStop = True
-                            LocationDialog.TextBoxLocationY.TabStop = True
+                    LocationDialog.TextBoxLocationX.ReadOnly = False
+                    LocationDialog.TextBoxLocationY.ReadOnly = False
+                    LocationDialog.TextBoxLocationX.TabStop = True
+                    LocationDialog.TextBoxLocationY.TabStop = True
 
-                            LocationDialog.TextBoxSizeWidth.ReadOnly = True
-                            LocationDialog.TextBoxSizeHeight.ReadOnly = True
-                            LocationDialog.TextBoxSizeWidth.TabStop = False
-                            LocationDialog.TextBoxSizeHeight.TabStop = False
+                    LocationDialog.TextBoxSizeWidth.ReadOnly = True
+                    LocationDialog.TextBoxSizeHeight.ReadOnly = True
+                    LocationDialog.TextBoxSizeWidth.TabStop = False
+                    LocationDialog.TextBoxSizeHeight.TabStop = False
 
-                            ' Filled from the dialog's own current screen Location, not from the
-                            ' stored values, and only after GridView_Location_Selected has run.
-                            LocationDialog.TextBoxLocationX.Text = CStr(LocationDialog.Location.X)
-                            LocationDialog.TextBoxLocationY.Text = CStr(LocationDialog.Location.Y)
+                    ' Filled from the dialog's own current screen Location, not from the
+                    ' stored values, and only after GridView_Location_Selected has run.
+                    LocationDialog.TextBoxLocationX.Text = CStr(LocationDialog.Location.X)
+                    LocationDialog.TextBoxLocationY.Text = CStr(LocationDialog.Location.Y)
 
-                            LocationDialog.TextBoxLocationX.Enabled = True
-                            LocationDialog.TextBoxLocationY.Enabled = True
-                            LocationDialog.TextBoxSizeWidth.Enabled = False
-                            LocationDialog.TextBoxSizeHeight.Enabled = False
+                    LocationDialog.TextBoxLocationX.Enabled = True
+                    LocationDialog.TextBoxLocationY.Enabled = True
+                    LocationDialog.TextBoxSizeWidth.Enabled = False
+                    LocationDialog.TextBoxSizeHeight.Enabled = False
 
-                            LocationDialog.TextBoxLocationX.ShortcutsEnabled = True
-                            LocationDialog.TextBoxLocationY.ShortcutsEnabled = True
-                            LocationDialog.TextBoxSizeWidth.ShortcutsEnabled = False
-                            LocationDialog.TextBoxSizeHeight.ShortcutsEnabled = False
+                    LocationDialog.TextBoxLocationX.ShortcutsEnabled = True
+                    LocationDialog.TextBoxLocationY.ShortcutsEnabled = True
+                    LocationDialog.TextBoxSizeWidth.ShortcutsEnabled = False
+                    LocationDialog.TextBoxSizeHeight.ShortcutsEnabled = False
 
-                            LocationDialog._pendingInitialResize = True
-                            Dim myReturn As DialogResult = LocationDialog.ShowDialog(Me)
+                    LocationDialog._pendingInitialResize = True
+                    Dim myReturn As DialogResult = LocationDialog.ShowDialog(Me)
 
-                            ' OK stores the dialog's values and No resets them to the 99999 "none"
-                            ' value. Any other result leaves the stored values alone, but the cell
-                            ' below is still redrawn from them.
-                            If myReturn = Windows.Forms.DialogResult.OK Then
-                                '値を格納
-                                EditedSettings.Groups(groupIndex).PositionsX(e.RowIndex) = LocationDialog.LocationX
-                                EditedSettings.Groups(groupIndex).PositionsY(e.RowIndex) = LocationDialog.LocationY
-                                ' データ変更フラグON メモリーとGridView（直接変更したデータ）を同期化
-                                Scale.IsEdited = True
+                    ' OK stores the dialog's values and No resets them to the 99999 "none"
+                    ' value. Any other result leaves the stored values alone, but the cell
+                    ' below is still redrawn from them.
+                    If myReturn = Windows.Forms.DialogResult.OK Then
+                        '値を格納
+                        EditedSettings.Groups(groupIndex).PositionsX(e.RowIndex) = LocationDialog.LocationX
+                        EditedSettings.Groups(groupIndex).PositionsY(e.RowIndex) = LocationDialog.LocationY
+                        ' データ変更フラグON メモリーとGridView（直接変更したデータ）を同期化
+                        Scale.IsEdited = True
 
-                            ElseIf myReturn = Windows.Forms.DialogResult.No Then
-                                '値を初期化
-                                EditedSettings.Groups(groupIndex).PositionsX(e.RowIndex) = 99999
-                                EditedSettings.Groups(groupIndex).PositionsY(e.RowIndex) = 99999
-                                ' データ変更フラグON メモリーとGridView（直接変更したデータ）を同期化
-                                Scale.IsEdited = True
-                            End If
+                    ElseIf myReturn = Windows.Forms.DialogResult.No Then
+                        '値を初期化
+                        EditedSettings.Groups(groupIndex).PositionsX(e.RowIndex) = 99999
+                        EditedSettings.Groups(groupIndex).PositionsY(e.RowIndex) = 99999
+                        ' データ変更フラグON メモリーとGridView（直接変更したデータ）を同期化
+                        Scale.IsEdited = True
+                    End If
 
-                            ' 99999 in both X and Y means no position and shows " - ". If only one
-                            ' of them is 99999, the numbers are shown. Y is left-padded to four
-                            ' characters, so X=120, Y=45 gives "120,   45".
-                            If EditedSettings.Groups(groupIndex).PositionsX(e.RowIndex) = 99999 _
-                            And EditedSettings.Groups(groupIndex).PositionsY(e.RowIndex) = 99999 Then
-                                dgv.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = " - "
-                            Else
-                                dgv.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = CStr(EditedSettings.Groups(groupIndex).PositionsX(e.RowIndex)) _
-                                                                                & ", " _
-                                                                                & EditedSettings.Groups(groupIndex).PositionsY(e.RowIndex).ToString.PadLeft(4, " "c)
-                            End If
-                            LocationDialog.Visible = False
+                    ' 99999 in both X and Y means no position and shows " - ". If only one
+                    ' of them is 99999, the numbers are shown. Y is left-padded to four
+                    ' characters, so X=120, Y=45 gives "120,   45".
+                    If EditedSettings.Groups(groupIndex).PositionsX(e.RowIndex) = 99999 _
+                    And EditedSettings.Groups(groupIndex).PositionsY(e.RowIndex) = 99999 Then
+                        dgv.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = " - "
+                    Else
+                        dgv.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = CStr(EditedSettings.Groups(groupIndex).PositionsX(e.RowIndex)) _
+                                                                        & ", " _
+                                                                        & EditedSettings.Groups(groupIndex).PositionsY(e.RowIndex).ToString.PadLeft(4, " "c)
+                    End If
+                    LocationDialog.Visible = False
 
-                        ElseIf dgv.Columns(e.ColumnIndex).Name = "colSize" Then
-                            'ウィンドウ設定：幅と高さ
-                            'サイズ設定書式を表示
-                            LocationDialog.FormBorderStyle = FormBorderStyle.SizableToolWindow
-                            LocationDialog.ToolTipHelp.SetToolTip(LocationDialog.ButtonNone, Config.GetMessage(108))
-                            LocationDialog.LabelDetailHelp.Text = Config.GetMessage(2)
+                ElseIf dgv.Columns(e.ColumnIndex).Name = "colSize" Then
+                    'ウィンドウ設定：幅と高さ
+                    'サイズ設定書式を表示
+                    LocationDialog.FormBorderStyle = FormBorderStyle.SizableToolWindow
+                    LocationDialog.ToolTipHelp.SetToolTip(LocationDialog.ButtonNone, Config.GetMessage(108))
+                    LocationDialog.LabelDetailHelp.Text = Config.GetMessage(2)
 
-                            LocationDialog.Mode = AreaSetForm.ModeSize
-                            LocationDialog.LabelSetting.Text = AreaSetForm.SizeSettingTitle
-                            LocationDialog.ButtonRndLocation.Enabled = False
-                            LocationDialog.ButtonRndSize.Enabled = True
+                    LocationDialog.Mode = AreaSetForm.ModeSize
+                    LocationDialog.LabelSetting.Text = AreaSetForm.SizeSettingTitle
+                    LocationDialog.ButtonRndLocation.Enabled = False
+                    LocationDialog.ButtonRndSize.Enabled = True
 
-                            GridView_Location_Selected(2, e)
+                    GridView_Location_Selected(2, e)
 
-                            LocationDialog.TextBoxLocationX.ReadOnly = True
-                            LocationDialog.TextBoxLocationY.ReadOnly = True
-                            LocationDialog.TextBoxLocationX.TabStop = False
-                            LocationDialog.TextBoxLocationY.TabStop = False
+                    LocationDialog.TextBoxLocationX.ReadOnly = True
+                    LocationDialog.TextBoxLocationY.ReadOnly = True
+                    LocationDialog.TextBoxLocationX.TabStop = False
+                    LocationDialog.TextBoxLocationY.TabStop = False
 
-                            LocationDialog.TextBoxSizeWidth.ReadOnly = False
-                            LocationDialog.TextBoxSizeHeight.ReadOnly = False
-                            LocationDialog.TextBoxSizeWidth.TabStop = True
-                            LocationDialog.TextBoxSizeHeight.TabStop = True
+                    LocationDialog.TextBoxSizeWidth.ReadOnly = False
+                    LocationDialog.TextBoxSizeHeight.ReadOnly = False
+                    LocationDialog.TextBoxSizeWidth.TabStop = True
+                    LocationDialog.TextBoxSizeHeight.TabStop = True
 
-                            LocationDialog.TextBoxLocationX.Enabled = False
-                            LocationDialog.TextBoxLocationY.Enabled = False
-                            LocationDialog.TextBoxSizeWidth.Enabled = True
-                            LocationDialog.TextBoxSizeHeight.Enabled = True
+                    LocationDialog.TextBoxLocationX.Enabled = False
+                    LocationDialog.TextBoxLocationY.Enabled = False
+                    LocationDialog.TextBoxSizeWidth.Enabled = True
+                    LocationDialog.TextBoxSizeHeight.Enabled = True
 
-                            LocationDialog.TextBoxLocationX.ShortcutsEnabled = False
-                            LocationDialog.TextBoxLocationY.ShortcutsEnabled = False
-                            LocationDialog.TextBoxSizeWidth.ShortcutsEnabled = True
-                            LocationDialog.TextBoxSizeHeight.ShortcutsEnabled = True
+                    LocationDialog.TextBoxLocationX.ShortcutsEnabled = False
+                    LocationDialog.TextBoxLocationY.ShortcutsEnabled = False
+                    LocationDialog.TextBoxSizeWidth.ShortcutsEnabled = True
+                    LocationDialog.TextBoxSizeHeight.ShortcutsEnabled = True
 
-                            LocationDialog._pendingInitialResize = True
-                            Dim myReturn As DialogResult = LocationDialog.ShowDialog(Me)
+                    LocationDialog._pendingInitialResize = True
+                    Dim myReturn As DialogResult = LocationDialog.ShowDialog(Me)
 
-                            ' Same rule as for position, with 0 as the "none" value.
-                            If myReturn = Windows.Forms.DialogResult.OK Then
-                                '値を格納
-                                EditedSettings.Groups(groupIndex).SizesX(e.RowIndex) = LocationDialog.ResultWidth
-                                EditedSettings.Groups(groupIndex).SizesY(e.RowIndex) = LocationDialog.ResultHeight
-                                ' データ変更フラグON メモリーとGridView（直接変更したデータ）を同期化
-                                Scale.IsEdited = True
+                    ' Same rule as for position, with 0 as the "none" value.
+                    If myReturn = Windows.Forms.DialogResult.OK Then
+                        '値を格納
+                        EditedSettings.Groups(groupIndex).SizesX(e.RowIndex) = LocationDialog.ResultWidth
+                        EditedSettings.Groups(groupIndex).SizesY(e.RowIndex) = LocationDialog.ResultHeight
+                        ' データ変更フラグON メモリーとGridView（直接変更したデータ）を同期化
+                        Scale.IsEdited = True
 
-                            ElseIf myReturn = Windows.Forms.DialogResult.No Then
-                                '値を初期化
-                                EditedSettings.Groups(groupIndex).SizesX(e.RowIndex) = 0
-                                EditedSettings.Groups(groupIndex).SizesY(e.RowIndex) = 0
-                                ' データ変更フラグON メモリーとGridView（直接変更したデータ）を同期化
-                                Scale.IsEdited = True
-                            End If
-                            ' A size of 0 by 0 means no size and shows " - ". Width 800 and height
-                            ' 600 give "800,  600".
-                            If EditedSettings.Groups(groupIndex).SizesX(e.RowIndex) = 0 And EditedSettings.Groups(groupIndex).SizesY(e.RowIndex) = 0 Then
-                                dgv.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = " - "
-                            Else
-                                dgv.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = CStr(EditedSettings.Groups(groupIndex).SizesX(e.RowIndex)) _
-                                                                                & ", " _
-                                                                                & EditedSettings.Groups(groupIndex).SizesY(e.RowIndex).ToString.PadLeft(4, " "c)
-                            End If
-                            LocationDialog.Visible = False
+                    ElseIf myReturn = Windows.Forms.DialogResult.No Then
+                        '値を初期化
+                        EditedSettings.Groups(groupIndex).SizesX(e.RowIndex) = 0
+                        EditedSettings.Groups(groupIndex).SizesY(e.RowIndex) = 0
+                        ' データ変更フラグON メモリーとGridView（直接変更したデータ）を同期化
+                        Scale.IsEdited = True
+                    End If
+                    ' A size of 0 by 0 means no size and shows " - ". Width 800 and height
+                    ' 600 give "800,  600".
+                    If EditedSettings.Groups(groupIndex).SizesX(e.RowIndex) = 0 And EditedSettings.Groups(groupIndex).SizesY(e.RowIndex) = 0 Then
+                        dgv.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = " - "
+                    Else
+                        dgv.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = CStr(EditedSettings.Groups(groupIndex).SizesX(e.RowIndex)) _
+                                                                        & ", " _
+                                                                        & EditedSettings.Groups(groupIndex).SizesY(e.RowIndex).ToString.PadLeft(4, " "c)
+                    End If
+                    LocationDialog.Visible = False
 
-                        ElseIf dgv.Columns(e.ColumnIndex).Name = "colShortCutKey" Then
-                            'ショートカットキー
-                            '設定ショートカットキー入力ウィンドウ呼び出し
-                            HookWindow.ShortCutKey = EditedSettings.Groups(groupIndex).ShortCutKeys(e.RowIndex)
-                            ' Sizes follow Scale.ScaleFactor. At 1.5 the font is 18 pt and the
-                            ' minimum size is 570 by 420.
-                            HookWindow.TextBoxShortCutKey.Font = New Font("ＭＳ ゴシック", 12.0F * Scale.ScaleFactor)
-                            HookWindow.MinimumSize = New Size(CInt(380.0F * Scale.ScaleFactor), CInt(280.0F * Scale.ScaleFactor))
-                            Dim myReturn As DialogResult = HookWindow.ShowDialog(Me)
+                ElseIf dgv.Columns(e.ColumnIndex).Name = "colShortCutKey" Then
+                    'ショートカットキー
+                    '設定ショートカットキー入力ウィンドウ呼び出し
+                    HookWindow.ShortCutKey = EditedSettings.Groups(groupIndex).ShortCutKeys(e.RowIndex)
+                    ' Sizes follow Scale.ScaleFactor. At 1.5 the font is 18 pt and the
+                    ' minimum size is 570 by 420.
+                    HookWindow.TextBoxShortCutKey.Font = New Font("ＭＳ ゴシック", 12.0F * Scale.ScaleFactor)
+                    HookWindow.MinimumSize = New Size(CInt(380.0F * Scale.ScaleFactor), CInt(280.0F * Scale.ScaleFactor))
+                    Dim myReturn As DialogResult = HookWindow.ShowDialog(Me)
 
-                            If myReturn = Windows.Forms.DialogResult.OK Then
-                                'OK
-                                EditedSettings.Groups(groupIndex).ShortCutKeys(e.RowIndex) = HookWindow.ShortCutKey
-                                ' データ変更フラグON メモリーとGridView（直接変更したデータ）を同期化
-                                Scale.IsEdited = True
+                    If myReturn = Windows.Forms.DialogResult.OK Then
+                        'OK
+                        EditedSettings.Groups(groupIndex).ShortCutKeys(e.RowIndex) = HookWindow.ShortCutKey
+                        ' データ変更フラグON メモリーとGridView（直接変更したデータ）を同期化
+                        Scale.IsEdited = True
 
-                            ElseIf myReturn = Windows.Forms.DialogResult.No Then
-                                EditedSettings.Groups(groupIndex).ShortCutKeys(e.RowIndex) = ""
-                                ' データ変更フラグON メモリーとGridView（直接変更したデータ）を同期化
-                                Scale.IsEdited = True
-                            End If
+                    ElseIf myReturn = Windows.Forms.DialogResult.No Then
+                        EditedSettings.Groups(groupIndex).ShortCutKeys(e.RowIndex) = ""
+                        ' データ変更フラグON メモリーとGridView（直接変更したデータ）を同期化
+                        Scale.IsEdited = True
+                    End If
 
-                            ' Runs for every dialog result, including cancel, so message 204 also
-                            ' appears when the key was already empty.
-                            If EditedSettings.Groups(groupIndex).ShortCutKeys(e.RowIndex) = "" Then
-                                dgv.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = "なし"
-                                ShowToolTipAutoHide(Config.GetMessage(204))
-                            Else
-                                dgv.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = EditedSettings.Groups(groupIndex).ShortCutKeys(e.RowIndex)
-                            End If
+                    ' Runs for every dialog result, including cancel, so message 204 also
+                    ' appears when the key was already empty.
+                    If EditedSettings.Groups(groupIndex).ShortCutKeys(e.RowIndex) = "" Then
+                        dgv.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = "なし"
+                        ShowToolTipAutoHide(Config.GetMessage(204))
+                    Else
+                        dgv.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = EditedSettings.Groups(groupIndex).ShortCutKeys(e.RowIndex)
+                    End If
 
-                        ElseIf dgv.Columns(e.ColumnIndex).Name = "colProcessName" Then
-                            'プロセス名をクリック
+                ElseIf dgv.Columns(e.ColumnIndex).Name = "colProcessName" Then
+                    'プロセス名をクリック
 
-                            '[プロセス名]ボタン押下処理
-                            Me.DataGridViewSettingArea.Enabled = False '同じセルをダブルクリックされないようグリッドビューをロック
-                            ' Nothing in this handler re-enables the grid or the form. That is
-                            ' left to whatever runs after TimerClickProcess starts.
-                            Scale.IsProcessPicked = False        'プロセス名取得完了フラグOFF
-                            ' ProcessPickRow receives the clicked row index. The process name at
-                            ' that row is cleared and its column 4 cell shows ActiveStatusText
-                            ' before the timer starts, so the row holds an empty name until a new
-                            ' one is stored.
-                            Scale.ProcessPickRow = e.RowIndex
-                            EditedSettings.Groups(groupIndex).ProcessNames(Scale.ProcessPickRow) = ""
-                            DataGridViewSettingArea.Rows(Scale.ProcessPickRow).Cells(4).Value = ActiveStatusText
-                            Me.Enabled = False '他操作ロック
-                            TimerClickProcess.Start()
+                    '[プロセス名]ボタン押下処理
+                    Me.DataGridViewSettingArea.Enabled = False '同じセルをダブルクリックされないようグリッドビューをロック
+                    ' Nothing in this handler re-enables the grid or the form. That is
+                    ' left to whatever runs after TimerClickProcess starts.
+                    Scale.IsProcessPicked = False        'プロセス名取得完了フラグOFF
+                    ' ProcessPickRow receives the clicked row index. The process name at
+                    ' that row is cleared and its column 4 cell shows ActiveStatusText
+                    ' before the timer starts, so the row holds an empty name until a new
+                    ' one is stored.
+                    Scale.ProcessPickRow = e.RowIndex
+                    EditedSettings.Groups(groupIndex).ProcessNames(Scale.ProcessPickRow) = ""
+                    DataGridViewSettingArea.Rows(Scale.ProcessPickRow).Cells(4).Value = ActiveStatusText
+                    Me.Enabled = False '他操作ロック
+                    TimerClickProcess.Start()
 
-                        End If
+                End If
 
-                        'クリックされたデータが[削除]の場合の処理
-                        If e.RowIndex >= 0 AndAlso e.RowIndex < dgv.Rows.Count Then
-                            ' Runs after every column branch above and checks the clicked cell's
-                            ' own text, so any cell whose value is exactly "削除" brings up the
-                            ' delete prompt.
-                            If dgv.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = "削除" Then
-                                If DialogHelper.MessageCommonDialogOK("この設定を削除します。" & Environment.NewLine &
-                                                         "設定名「" & dgv.Rows(e.RowIndex).Cells(0).Value & "」", MessageBoxIcon.Question, MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.Yes Then
-                                    '削除された行で、モデルからも削除する
-                                    dgv.Rows.RemoveAt(e.RowIndex)
-                                    dgv.CurrentCell = Nothing       'クリック（ダブルクリック）されたセルの選択を解除
-                                    dgv.ClearSelection()
-                                    ' Each of the seven per-row arrays is trimmed at the same
-                                    ' index the grid row was removed from, so grid row N and array
-                                    ' position N keep describing the same entry. A new per-row
-                                    ' array needs its own line here.
-                                    DialogHelper.RemoveArrayElement(e.RowIndex, EditedSettings.Groups(groupIndex).AreaNames)
-                                    DialogHelper.RemoveArrayElement(e.RowIndex, EditedSettings.Groups(groupIndex).ShortCutKeys)
-                                    DialogHelper.RemoveArrayElement(e.RowIndex, EditedSettings.Groups(groupIndex).SizesX)
-                                    DialogHelper.RemoveArrayElement(e.RowIndex, EditedSettings.Groups(groupIndex).SizesY)
-                                    DialogHelper.RemoveArrayElement(e.RowIndex, EditedSettings.Groups(groupIndex).PositionsX)
-                                    DialogHelper.RemoveArrayElement(e.RowIndex, EditedSettings.Groups(groupIndex).PositionsY)
-                                    DialogHelper.RemoveArrayElement(e.RowIndex, EditedSettings.Groups(groupIndex).ProcessNames)
+                'クリックされたデータが[削除]の場合の処理
+                If e.RowIndex >= 0 AndAlso e.RowIndex < dgv.Rows.Count Then
+                    ' Runs after every column branch above and checks the clicked cell's
+                    ' own text, so any cell whose value is exactly "削除" brings up the
+                    ' delete prompt.
+                    If dgv.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = "削除" Then
+                        If DialogHelper.MessageCommonDialogOK("この設定を削除します。" & Environment.NewLine &
+                                                 "設定名「" & dgv.Rows(e.RowIndex).Cells(0).Value & "」", MessageBoxIcon.Question, MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.Yes Then
+                            '削除された行で、モデルからも削除する
+                            dgv.Rows.RemoveAt(e.RowIndex)
+                            dgv.CurrentCell = Nothing       'クリック（ダブルクリック）されたセルの選択を解除
+                            dgv.ClearSelection()
+                            ' Each of the seven per-row arrays is trimmed at the same
+                            ' index the grid row was removed from, so grid row N and array
+                            ' position N keep describing the same entry. A new per-row
+                            ' array needs its own line here.
+                            DialogHelper.RemoveArrayElement(e.RowIndex, EditedSettings.Groups(groupIndex).AreaNames)
+                            DialogHelper.RemoveArrayElement(e.RowIndex, EditedSettings.Groups(groupIndex).ShortCutKeys)
+                            DialogHelper.RemoveArrayElement(e.RowIndex, EditedSettings.Groups(groupIndex).SizesX)
+                            DialogHelper.RemoveArrayElement(e.RowIndex, EditedSettings.Groups(groupIndex).SizesY)
+                            DialogHelper.RemoveArrayElement(e.RowIndex, EditedSettings.Groups(groupIndex).PositionsX)
+                            DialogHelper.RemoveArrayElement(e.RowIndex, EditedSettings.Groups(groupIndex).PositionsY)
+                            DialogHelper.RemoveArrayElement(e.RowIndex, EditedSettings.Groups(groupIndex).ProcessNames)
 
-                                    ' データ変更フラグON メモリーとGridView（直接変更したデータ）を同期化
-                                    Scale.IsEdited = True
-                                End If
-                            End If
+                            ' データ変更フラグON メモリーとGridView（直接変更したデータ）を同期化
+                            Scale.IsEdited = True
                         End If
                     End If
                 End If

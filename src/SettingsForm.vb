@@ -127,7 +127,7 @@ Partial Public Class SettingsForm
 			' The file list is taken once, from the folder of the main environment file, before
 			' any settings are read. If that folder is missing, the call throws and the Catch
 			' block closes the form.
-			Dim _arypathCurrentProperty As String() = IO.Directory.GetFiles(IO.Path.GetDirectoryName(Me.Scale.EnvironmentFilePath))
+			Dim settingsFolderFiles As String() = IO.Directory.GetFiles(IO.Path.GetDirectoryName(Me.Scale.EnvironmentFilePath))
 			Dim _strFileExt As String = ""
 			If IO.File.Exists(Me.Scale.EnvironmentFilePath) Then
 				' A missing main file is skipped silently. A file that exists but cannot be read
@@ -142,7 +142,7 @@ Partial Public Class SettingsForm
 			' copy runs only after the extra files are merged. The right-click handler repeats the
 			' same two-step order.
 			Call Config.CopySettingsGroups(Me.LoadedSettings, Me.EditedSettings, False)  '起動時の設定をメモリへ配置
-			For Each _strPath As String In _arypathCurrentProperty
+			For Each _strPath As String In settingsFolderFiles
 				_DicKeyAndValue = New Dictionary(Of String, String)
 
 				_strFileExt = IO.Path.GetExtension(_strPath)

@@ -712,10 +712,10 @@ Public Class WinApi
     ''' <returns></returns>
     Friend Function BoolToOnOff(ByVal b As Boolean) As String
         ' Produces the only two strings that OnOffToBool maps back.
-        Dim rone As String = ""
-        If (b) Then rone = "ON" Else rone = "OFF"
+        Dim result As String = ""
+        If (b) Then result = "ON" Else result = "OFF"
 
-        Return rone
+        Return result
     End Function
 
     Friend Function OnOffToBool(ByVal ONOFF As String) As Boolean
